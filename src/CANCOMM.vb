@@ -137,3 +137,5 @@ Class CANCOMM
 #End Region
 
 End Class
+
+Friend Delegate Sub COP_t_EventCallback(ByVal QueNum As Byte, ByVal CanLine As Byte)

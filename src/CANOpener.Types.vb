@@ -46,4 +46,25 @@ Friend Enum CANCOMMPDOType As Short
     R_PDO_TYP_TX = 1
 End Enum
 
+Friend Enum TCanType
+    unknown = 0
+    U8
+    U16
+    U32
+    U64
+    S8
+    S16
+    S32
+    S64
+    F32
+    F64
+    STR
+    Bin = 12
+End Enum
+
+Friend Enum CAN_ERRORS
+    ERR_OK = 0
+    ERR_READQUEEMPTY = 1
+End Enum
+
 #End Region

@@ -1,4 +1,3 @@
-Imports System.IO.File
 Imports System.IO
 
 Partial Public Class MainForm

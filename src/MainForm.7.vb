@@ -61,5 +61,25 @@ Partial Public Class MainForm
         isHighlighted
     End Enum
 
+    Private Const ColEnable As Integer = DGVColumns.Enabled
+    Private Const ColEDS As Integer = DGVColumns.Node
+    Private Const ColDescription As Integer = DGVColumns.Description
+    Private Const ColIndex As Integer = DGVColumns.Index
+    Private Const ColSubindex As Integer = DGVColumns.SubIndex
+    Private Const ColType As Integer = DGVColumns.Type
+    Private Const ColByteOffset As Integer = DGVColumns.ByteOffset
+    Private Const ColAccess As Integer = DGVColumns.Access
+    Private Const ColFormat As Integer = DGVColumns.ReadFormat
+    Private Const ColReadData As Integer = DGVColumns.ReadData
+    Private Const ColReadStatus As Integer = DGVColumns.ReadStatus
+    Private Const ColReadSubmit As Integer = DGVColumns.ReadButton
+    Private Const ColWriteData As Integer = DGVColumns.WriteData
+    Private Const ColWriteSubmit As Integer = DGVColumns.WriteButton
+    Private Const ColWriteStatus As Integer = DGVColumns.WriteStatus
+    Private Const ColReadRequested As Integer = DGVColumns.ReadAge
+    Private Const ColWriteRequested As Integer = DGVColumns.WriteAge
+    Private Const ColHeader As Integer = DGVColumns.isHeading
+    Private Const ColHighlight As Integer = DGVColumns.isHighlighted
+
 
 End Class

@@ -3,8 +3,44 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Microsoft.VisualBasic.FileIO
 
+<Flags()> Enum TStartupAxisType
+  mvStartupAxisNone = 0
+  mvStartupAxisX = 1
+  mvStartupAxisY1 = 2
+  mvStartupAxisY2 = 4
+  mvStartupAxisY3 = 8
+  mvStartupAxisY4 = 16
+End Enum
+
+Enum TScaleType
+  mvLinearScale = 0
+  mvLogScale = 1
+End Enum
+
+Enum TTimeUnits
+  mvSeconds = 0
+  mvMinutes = 1
+End Enum
+
+Enum TTimeMode
+  mvRelative = 0
+  mvAbsolute = 1
+End Enum
+
 ''' <summary>A class to write in MultiVu's .dat file format.</summary>
 Class MultiVuDataFile : Implements IDisposable
+
+  ''' <summary>One column of the file: its label, position and the value waiting to be written.</summary>
+  Private Class DataColumn
+    Public Label As String
+    Public index As Integer
+    Public StartupAxis As TStartupAxisType
+    Public ScaleType As TScaleType
+    Public Persistent As Boolean
+    Public FieldGroup As String
+    Public IsFresh As Boolean
+    Public Value As Object
+  End Class
 
   Dim ColumnList As Collection
   Dim FNS As String

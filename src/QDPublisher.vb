@@ -242,6 +242,8 @@ Class RENRIRIAEventPublisher
 #End Region
 
 End Class
+Delegate Sub PDOEventDelegate(ByVal args As PDOEventArgs)
+Delegate Sub EmergencyEventDelegate(ByVal args As EmergencyEventArgs)
 Class PDOEventArgs
     Inherits EventArgs
     Public pdo As PDOData
