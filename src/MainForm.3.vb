@@ -178,7 +178,7 @@ Partial Public Class MainForm
                         WriteCDLFile(fileName)
                 End Select
 
-                SetLastCOPPath(fileName.Remove(fileName.LastIndexOf("\"c)))
+                SetLastCOPPath(Path.GetDirectoryName(fileName))
             End If
         End Using
     End Sub

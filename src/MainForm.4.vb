@@ -424,7 +424,7 @@ Partial Public Class MainForm
 
                     ' The folder of the chosen file is remembered and saved in settings for the
                     ' next dialog.
-                    SetLastCOPPath(op.Remove(op.LastIndexOf("\"c)))
+                    SetLastCOPPath(Path.GetDirectoryName(op))
 
                     ' The text after the last dot, upper-cased, picks the reader. Unlisted
                     ' extensions are ignored.

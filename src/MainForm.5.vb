@@ -315,7 +315,7 @@ Partial Public Class MainForm
                     AddExtensionIfNeeded(copFilePath, ".cop")
                     ' Keeps the text before the last backslash as the folder for the next save
                     ' dialog.
-                    SetLastCOPPath(copFilePath.Remove(copFilePath.LastIndexOf("\"c)))
+                    SetLastCOPPath(Path.GetDirectoryName(copFilePath))
                     SaveCANOpenerFile(copFilePath)
                 End If
             End With

@@ -559,10 +559,10 @@ Partial Public Class MainForm
 
         AddExtensionIfNeeded(logFileNameAndPath, ".dat")
         ' Set log file path
-        logFilePath = logFileNameAndPath.Remove(logFileNameAndPath.LastIndexOf("\"c))
+        logFilePath = System.IO.Path.GetDirectoryName(logFileNameAndPath)
         My.Settings.LogFilePath = logFilePath
         ' Set log file name
-        logFileName = logFileNameAndPath.Substring(logFileNameAndPath.LastIndexOf("\"c) + 1)
+        logFileName = System.IO.Path.GetFileName(logFileNameAndPath)
 
         SetLoggingStatus("Off")
 
