@@ -21,11 +21,6 @@ Public Class GetModel6000Descriptions
     Private Sub btnAddToGrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddToGrid.Click
         Dim mainFrm As MainForm = DirectCast(Owner, MainForm)
 
-        If lbFiles.Items.Count = 0 Then
-            MsgBox("Choose one or more files first.", MsgBoxStyle.Exclamation, "CANOpener")
-            Exit Sub
-        End If
-
         ' Rows can't be added while the owner is logging to file.
         If Not mainFrm.TestGridEditingAllowedAndShowMessage() Then
             Exit Sub
@@ -58,33 +53,16 @@ Public Class GetModel6000Descriptions
     ''' Parses one PPMS line as OpenCDLFile does: at least 4 characters, the 4th is "x", the 1st is
     ''' the channel digit, the 2nd and 3rd the number within the channel, and the description starts
     ''' at the 5th. The item is number + 32 * (channel - 1), e.g. "207xFoo" gives item 39, "Foo".
-    ''' Returns False (item and description untouched) for a line that doesn't fit, including a
-    ''' channel 0 or an item outside 0..255.
+    ''' Returns False for a line that doesn't fit.
     ''' </summary>
     Friend Shared Function TryParsePPMSLine(ByVal line As String, ByRef item As Integer, ByRef description As String) As Boolean
-        If line Is Nothing OrElse line.Length < 4 Then
+        If line.Length < 4 OrElse line.Substring(3, 1) <> "x" Then Return False
+        Try
+            Dim PPMSChannel As Byte = CByte(line.Substring(0, 1))
+            item = CInt(line.Substring(1, 2)) + 32 * (PPMSChannel - 1)
+        Catch ex As InvalidCastException
             Return False
-        End If
-        If line.Substring(3, 1) <> "x" Then
-            Return False
-        End If
-
-        Dim channel As Integer
-        If Not Char.IsDigit(line(0)) OrElse Not Integer.TryParse(line.Substring(0, 1), channel) OrElse channel < 1 Then
-            Return False
-        End If
-
-        Dim number As Integer
-        If Not Integer.TryParse(line.Substring(1, 2), Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowTrailingWhite, Globalization.CultureInfo.InvariantCulture, number) Then
-            Return False
-        End If
-
-        Dim parsedItem As Integer = number + 32 * (channel - 1)
-        If parsedItem < 0 OrElse parsedItem > 255 Then
-            Return False
-        End If
-
-        item = parsedItem
+        End Try
         description = line.Substring(4)
         Return True
     End Function

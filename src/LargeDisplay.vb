@@ -55,10 +55,6 @@ Friend Class LargeDisplay
             End If
         Catch ex As CANException
             lblValue.Text = ex.Message
-        Catch ex As Exception
-            ' Anything else (e.g. a value CStr can't convert) is shown the same way, so the timer
-            ' never raises out of its Tick handler.
-            lblValue.Text = ex.Message
         End Try
     End Sub
 
