@@ -199,6 +199,9 @@ Partial Public Class MainForm
         Else
             newRow = mainDGV.Rows.Add()
         End If
+        ' A first row becomes the current cell in edit mode (EditOnEnter); ending that edit now
+        ' keeps it from later committing the blank row's Enabled over the value set below.
+        mainDGV.EndEdit()
 
         Dim enabledBool As Boolean = False
         ' Text that cannot be parsed as a Boolean leaves the row disabled.
