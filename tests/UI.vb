@@ -63,6 +63,13 @@ Friend Module UI
         thread.IsBackground = True
         thread.Start()
         ready.WaitOne()
+        ' Mono's finalizers fail at exit on forms still owned by the main form.
+        AddHandler AppDomain.CurrentDomain.ProcessExit,
+            Sub() RunOnThread(Sub()
+                                  For Each form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                      form.Owner = Nothing
+                                  Next
+                              End Sub)
         RunOnThread(Sub()
                 CANOpener.My.MySettings.Default.Reset()
                 Dim form = CANOpener.My.MyProject.Forms.MainForm
