@@ -51,7 +51,7 @@ Partial Public Class MainForm
         Next
 
         'add in a 'default' row
-        AddRowWithValues(True, "", "", "", "---Heading---", NO_DATA_STRING, "0", "", "", "", "", "", "", True, r + 1, -1)
+        AddRowWithValues(True, "", "", "", "---Heading---", NO_DATA_STRING, "0", "", "", "", "", "", "", True, False, r + 1)
     End Sub
 
     Private Sub DeleteSelectionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteSelectionToolStripMenuItem.Click
