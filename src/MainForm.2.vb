@@ -228,6 +228,8 @@ Partial Public Class MainForm
         If Not commandLineFileOpened And My.Settings.BeginnerMode Then
             'Add blank row for use in Beginner Mode:
             Dim newRow As DataGridViewRow = mainDGV.Rows(mainDGV.Rows.Add(1))
+            ' As in AddRowWithValues: end the new row's edit so it can't commit a blank Enabled later.
+            mainDGV.EndEdit()
             SetDefaultCellValues(newRow)
             'Clear edited (not sure if/why it's necessary):
             gridHasBeenEdited = False
