@@ -183,7 +183,7 @@ Friend Class AlarmForm
 
     Private Sub btnForceAlarm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnForceAlarm.Click
         Dim node As Byte
-        Dim alarmNo As Byte
+        Dim alarmNo As SByte
 
         If GetNodeID(node, tbForceNode) Then
             If GetAlarmNumber(alarmNo, tbForceAlarmNumber) Then
