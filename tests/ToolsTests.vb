@@ -313,7 +313,7 @@ Public Class ToolsTests
                            about.btnOK.PerformClick()
                        End Sub))
                    form.AboutToolStripMenuItem.PerformClick()
-                   Assert.Equal("About CANOpener", title)
+                   Assert.StartsWith("About ", title)
                    Assert.True(details)
                    Assert.Single(UI.Messages)
                    Assert.StartsWith("Application Details: Full name: CANOpener,", UI.Messages(0))

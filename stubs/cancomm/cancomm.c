@@ -465,6 +465,16 @@ static void announce(cop_callback_t rxpdo, int new_pdo, cop_callback_t emcy, int
         emcy(0, 0);
 }
 
+/* The callbacks run on a short-lived thread: a thread that has called into Mono stays attached
+ * to the caller's AppDomain until it ends, and the watcher never ends, which hangs the unload. */
+struct ann { cop_callback_t rxpdo; int new_pdo; cop_callback_t emcy; int new_emcy; };
+static void *announcer(void *arg)
+{
+    struct ann *a = arg;
+    announce(a->rxpdo, a->new_pdo, a->emcy, a->new_emcy);
+    return NULL;
+}
+
 static void *watcher(void *arg)
 {
     struct timespec ts;
@@ -483,7 +493,12 @@ static void *watcher(void *arg)
         emcy = g_cb_emcy;
         pthread_mutex_unlock(&g_lock);
 
-        announce(rxpdo, new_pdo, emcy, new_emcy);
+        if ((new_pdo && rxpdo) || (new_emcy && emcy)) {
+            struct ann a = { rxpdo, new_pdo, emcy, new_emcy };
+            pthread_t th;
+            if (pthread_create(&th, NULL, announcer, &a) == 0)
+                pthread_join(th, NULL);
+        }
     }
     return NULL;
 }
