@@ -65,11 +65,15 @@ Friend Module UI
         ready.WaitOne()
         ' Mono's finalizers fail at exit on forms still owned by the main form.
         AddHandler AppDomain.CurrentDomain.ProcessExit,
-            Sub() RunOnThread(Sub()
-                                  For Each form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                      form.Owner = Nothing
-                                  Next
-                              End Sub)
+            Sub()
+                RunOnThread(Sub()
+                                For Each form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                    form.Owner = Nothing
+                                Next
+                                Application.ExitThread()
+                            End Sub)
+                thread.Join(5000)
+            End Sub
         RunOnThread(Sub()
                 CANOpener.My.MySettings.Default.Reset()
                 Dim form = CANOpener.My.MyProject.Forms.MainForm
