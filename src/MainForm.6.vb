@@ -282,6 +282,10 @@ Partial Public Class MainForm
         mainDGV.Columns(ColEnable).ReadOnly = False
         mainDGV.Columns(ColWriteData).ReadOnly = False
         mainDGV.Columns(ColWriteSubmit).ReadOnly = False
+        ' The result columns stay read-only, as MainForm_Load set them.
+        mainDGV.Columns(ColReadData).ReadOnly = True
+        mainDGV.Columns(ColReadStatus).ReadOnly = True
+        mainDGV.Columns(ColWriteStatus).ReadOnly = True
 
     End Sub
 
