@@ -85,7 +85,7 @@ Public Class FindStringForm
                 ' Compares a grid column index with DGVColumns values, so each enum value must
                 ' equal its column's position in the grid. Both sides are lowercased, so the match
                 ' ignores case.
-                If columnsToSearch.Contains(colIdx) AndAlso MainForm.mainDGV.Item(colIdx, rowIdx).Value.ToString.ToLower.Contains(stringToFind) Then
+                If columnsToSearch.Contains(colIdx) AndAlso Convert.ToString(MainForm.mainDGV.Item(colIdx, rowIdx).Value).ToLower.Contains(stringToFind) Then
                     MainForm.mainDGV.FirstDisplayedScrollingRowIndex = rowIdx
                     MainForm.mainDGV.ClearSelection()
                     MainForm.mainDGV.Item(colIdx, rowIdx).Selected = True

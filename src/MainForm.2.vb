@@ -217,6 +217,9 @@ Partial Public Class MainForm
         SetAutomaticRowAddition(My.Settings.AutomaticRowAddition)
         SetBoldStatusOnReadAndWrite(My.Settings.BoldStatusOnReadAndWrite)
 
+        'Load log file:
+        SetLogFile(My.Settings.LogFilePath & "\CANOpener.dat")
+
         'Check for and open *.QDCANOPEN file from command line:
         Dim commandArgs() As String = Environment.GetCommandLineArgs()
         Dim commandLineFileOpened As Boolean = False
@@ -234,9 +237,6 @@ Partial Public Class MainForm
             'Clear edited (not sure if/why it's necessary):
             gridHasBeenEdited = False
         End If
-
-        'Load log file:
-        SetLogFile(My.Settings.LogFilePath & "\CANOpener.dat")
 
         SetLoggingStatus("Off")
 

@@ -508,7 +508,7 @@ Partial Public Class MainForm
     Private Sub SanitizeDescriptions()
         ' Removes all quotes from the description cells in the DGV
         For Each row As DataGridViewRow In mainDGV.Rows
-            If row.Cells(ColDescription).Value.ToString.Contains(ControlChars.Quote) Then
+            If Convert.ToString(row.Cells(ColDescription).Value).Contains(ControlChars.Quote) Then
                 row.Cells(ColDescription).Value = row.Cells(ColDescription).Value.ToString.Replace(ControlChars.Quote, " "c)
             End If
         Next

@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Text.RegularExpressions
 Imports System.Threading
 
 Public Class FileTests
@@ -105,12 +106,15 @@ Public Class FileTests
                End Sub)
     End Sub
 
+    ' The file keeps its own log file: Acquire One, clicked in the started program, writes it.
     <Fact>
     Public Sub FileNamedOnCommandLineOpensAtStart()
-        Dim cop As String = Nothing
+        Dim cop As String = Nothing, ownLog As String = Nothing
         UI.Run(Sub()
                    cop = Path.Combine(Folder("cmdline"), "cmdline.cop")
+                   ownLog = Path.Combine(Folder("cmdline"), "own.dat")
                    WriteCop(cop, "True|3|Started|0x6000|0x1|Unsigned-16|0|RO|Decimal|||||False|False")
+                   File.WriteAllText(cop, File.ReadAllText(cop).Replace("LogFile=", "LogFile=" & ownLog))
                End Sub)
         Dim exe = Path.Combine(Path.GetDirectoryName(New Uri(GetType(FileTests).Assembly.CodeBase).LocalPath), "CANOpener.exe")
         Dim info As New ProcessStartInfo("mono", """" & exe & """ """ & cop & """") With {.UseShellExecute = False}
@@ -123,6 +127,13 @@ Public Class FileTests
                     Thread.Sleep(300)
                 Loop
                 Assert.Contains("""cmdline.cop - CANOpener""", WindowNames())
+                Dim ids = Regex.Match(WindowNames(), "(0x[0-9a-f]+) ""cmdline\.cop - CANOpener"".*?(0x[0-9a-f]+) ""Acquire One""", RegexOptions.Singleline).Groups
+                Process.Start("xdotool", "windowraise " & ids(1).Value & " mousemove --window " & ids(2).Value & " 5 5 click 1").WaitForExit()
+                deadline = DateTime.Now.AddSeconds(10)
+                Do Until File.Exists(ownLog) OrElse DateTime.Now > deadline
+                    Thread.Sleep(300)
+                Loop
+                Assert.True(File.Exists(ownLog))
             Finally
                 program.Kill()
             End Try

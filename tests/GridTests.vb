@@ -322,43 +322,51 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: Sanitize Descriptions after its confirm box.
+    ' Job 4: Sanitize Descriptions after its confirm box, past the empty new row of Automatic Row Addition.
     <Fact>
     Public Sub SanitizeDescriptionsRemovesQuotesWhenConfirmed()
         UI.Run(Sub()
                    Dim form = Grid(), g = form.mainDGV
+                   Dim item = form.AutomaticRowAdditionToolStripMenuItem
                    Add(form, "3", "0x6000", "1", "Unsigned-16", "RO", description:="a ""b""")
                    Heading(form, """H""")
                    UI.Answers.Enqueue(DialogResult.Cancel)
                    form.SanitizeDescriptionsToolStripMenuItem.PerformClick()
                    Assert.Equal("a ""b"",""H""", Texts(g, C.Description))
-                   form.SanitizeDescriptionsToolStripMenuItem.PerformClick()
+                   item.PerformClick()
+                   Try
+                       form.SanitizeDescriptionsToolStripMenuItem.PerformClick()
+                   Finally
+                       item.PerformClick()
+                   End Try
                    Assert.Equal("a  b , H ", Texts(g, C.Description))
                    Assert.Equal(2, UI.Messages.Count)
                End Sub)
     End Sub
 
-    ' Job 7: Find / Find Next, with wrap and not found.
+    ' Job 7: Find / Find Next in all columns, past an unread row, with wrap and not found.
     <Fact>
     Public Sub FindAndFindNextGoToMatches()
         UI.Run(Sub()
                    Dim form = Grid(), g = form.mainDGV
                    Dim find = CType(UI.GetField(form, "frmFind"), CANOpener.FindStringForm)
                    Try
+                       form.AddRowWithValues("True", "3", "0x1008", "0x0", "Module Name", "String", "0", "Decimal", Nothing, Nothing, "", Nothing, "RO", False, False)
                        Add(form, "3", "0x6000", "1", "Unsigned-16", "RO", description:="alpha one")
                        Add(form, "3", "0x6000", "1", "Unsigned-16", "RO", description:="beta")
                        Add(form, "3", "0x6000", "1", "Unsigned-16", "RO", description:="Alpha two")
                        g.CurrentCell = g(C.ReadData, 0)
                        form.FindToolStripMenuItem.PerformClick()
                        Assert.True(UI.WaitFor(Function() find.Visible))
+                       find.btnSetAll.PerformClick()
                        find.tbStringToFind.Text = "ALPHA"
                        find.btnFindNext.PerformClick()
-                       Assert.Equal(New Point(C.Description, 0), g.CurrentCellAddress)
+                       Assert.Equal(New Point(C.Description, 1), g.CurrentCellAddress)
                        form.FindNextToolStripMenuItem.PerformClick()
-                       Assert.Equal(New Point(C.Description, 2), g.CurrentCellAddress)
+                       Assert.Equal(New Point(C.Description, 3), g.CurrentCellAddress)
                        Assert.Equal("", find.lblStatus.Text)
                        form.FindNextToolStripMenuItem.PerformClick()
-                       Assert.Equal(New Point(C.Description, 0), g.CurrentCellAddress)
+                       Assert.Equal(New Point(C.Description, 1), g.CurrentCellAddress)
                        Assert.Equal("Reached bottom and wrapped around to top.", find.lblStatus.Text)
                        find.tbStringToFind.Text = "gamma"
                        form.FindNextToolStripMenuItem.PerformClick()
