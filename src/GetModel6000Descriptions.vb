@@ -55,7 +55,7 @@ Public Class GetModel6000Descriptions
     ''' at the 5th. The item is number + 32 * (channel - 1), e.g. "207xFoo" gives item 39, "Foo".
     ''' Returns False for a line that doesn't fit.
     ''' </summary>
-    Friend Shared Function TryParsePPMSLine(ByVal line As String, ByRef item As Integer, ByRef description As String) As Boolean
+    Private Shared Function TryParsePPMSLine(ByVal line As String, ByRef item As Integer, ByRef description As String) As Boolean
         If line.Length < 4 OrElse line.Substring(3, 1) <> "x" Then Return False
         Try
             Dim PPMSChannel As Byte = CByte(line.Substring(0, 1))

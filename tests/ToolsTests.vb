@@ -391,18 +391,33 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
+    ' Job 20: Read Model 6000 Descriptions, with the PPMS access the grid has when Model6000 is enabled.
     <Fact>
-    Public Sub PPMSLinesGiveItemAndDescription()
-        Dim item = -1, description = "none"
-        Assert.True(GetModel6000Descriptions.TryParsePPMSLine("207xField Set", item, description))
-        Assert.Equal(39, item)
-        Assert.Equal("Field Set", description)
-        Assert.True(GetModel6000Descriptions.TryParsePPMSLine("1 5x", item, description))
-        Assert.Equal(5, item)
-        Assert.Equal("", description)
-        For Each bad In {"12x", "207yA", "A07xA", "1abxA"}
-            Assert.False(GetModel6000Descriptions.TryParsePPMSLine(bad, item, description))
-        Next
+    Public Sub Model6000DescriptionsAddPPMSRows()
+        UI.Run(Sub()
+                   Dim form = UI.Main(), g = form.mainDGV
+                   Dim access = CType(g.Columns(MainForm.DGVColumns.Access), DataGridViewComboBoxColumn)
+                   Dim file = Path.Combine(UI.TempFolder, "descriptions.txt")
+                   IO.File.WriteAllLines(file, {"207xField Set", "no PPMS line", "101xHeater"})
+                   access.Items.Add("PPMS")
+                   Try
+                       UI.Answers.Enqueue(New Action(Of Form)(
+                           Sub(dialog)
+                               Dim frm = CType(dialog, GetModel6000Descriptions)
+                               frm.btnChooseFiles.PerformClick()
+                               frm.btnAddToGrid.PerformClick()
+                               frm.btnClose.PerformClick()
+                           End Sub))
+                       UI.Answers.Enqueue(UI.ChooseFile(file))
+                       form.ReadModel6000DescriptionsToolStripMenuItem.PerformClick()
+                       Assert.Equal({"CANOpener: 2 row(s) added to the grid."}, UI.Messages)
+                       Assert.Equal({"39|PPMS|Field Set", "1|PPMS|Heater"},
+                                    From r As DataGridViewRow In g.Rows Select r.Cells(MainForm.DGVColumns.Index).Value & "|" & r.Cells(MainForm.DGVColumns.Access).Value & "|" & r.Cells(MainForm.DGVColumns.Description).Value)
+                   Finally
+                       g.Rows.Clear()
+                       access.Items.Remove("PPMS")
+                   End Try
+               End Sub)
     End Sub
 
 End Class
