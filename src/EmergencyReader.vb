@@ -123,17 +123,18 @@ Module EmergencyReader
                 index = 1 'Values won't be sent with alarm indexes, only subindexes, and all are formatted as strings.
             End If
 
-            ' Placeholders take values from consecutive bytes, in order. %d, %u and %x use 2 bytes
-            ' as S16; the %l forms use 4 bytes as S32; %f, %g and %e use 4 bytes as F32.
+            ' Placeholders take values from consecutive bytes, in order; each value replaces the first
+            ' placeholder still left. %d, %u and %x use 2 bytes as S16; the %l forms use 4 bytes as
+            ' S32; %f, %g and %e use 4 bytes as F32.
             For Each m As Match In Regex.Matches(emcy.ErrorString, "(%d|%u|%x|%ld|%lu|%lx|%f|%g|%e)")
                 If m.Value = "%d" Or m.Value = "%u" Or m.Value = "%x" Then
-                    emcy.ErrorString = emcy.ErrorString.Replace(m.Value, CStr(can.GetValueFromDomain(data, index, TCanType.S16, 0, False)))
+                    emcy.ErrorString = Replace(emcy.ErrorString, m.Value, CStr(can.GetValueFromDomain(data, index, TCanType.S16, 0, False)), 1, 1)
                     index = CByte(index + 2)
                 ElseIf m.Value = "%ld" Or m.Value = "%lu" Or m.Value = "%lx" Then
-                    emcy.ErrorString = emcy.ErrorString.Replace(m.Value, CStr(can.GetValueFromDomain(data, index, TCanType.S32, 0, False)))
+                    emcy.ErrorString = Replace(emcy.ErrorString, m.Value, CStr(can.GetValueFromDomain(data, index, TCanType.S32, 0, False)), 1, 1)
                     index = CByte(index + 4)
                 ElseIf m.Value = "%f" Or m.Value = "%g" Or m.Value = "%e" Then
-                    emcy.ErrorString = emcy.ErrorString.Replace(m.Value, CStr(can.GetValueFromDomain(data, index, TCanType.F32, 0, False)))
+                    emcy.ErrorString = Replace(emcy.ErrorString, m.Value, CStr(can.GetValueFromDomain(data, index, TCanType.F32, 0, False)), 1, 1)
                     index = CByte(index + 4)
                 End If
 

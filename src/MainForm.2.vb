@@ -344,6 +344,8 @@ Partial Public Class MainForm
         If TypeOf e.Control Is ComboBox Then
             Dim CB As ComboBox = CType(e.Control, ComboBox)
             If CB IsNot Nothing Then
+                ' The grid reuses its editing control, so the handler is attached once only.
+                RemoveHandler CB.SelectedIndexChanged, AddressOf accessComboBox_SelectedIndexChanged
                 AddHandler CB.SelectedIndexChanged, AddressOf accessComboBox_SelectedIndexChanged
             End If
         End If
@@ -467,14 +469,16 @@ Partial Public Class MainForm
 
         Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
 
-        For Each row As DataGridViewRow In mainDGV.Rows
+        ' A copy of the row list, made on the UI thread, is walked, so rows added or removed there
+        ' during the pass don't end it; a row removed meanwhile (Index -1) is passed over.
+        For Each row As DataGridViewRow In CType(Invoke(New Func(Of DataGridViewRow())(Function() mainDGV.Rows.Cast(Of DataGridViewRow)().ToArray())), DataGridViewRow())
             ' Cancellation is checked once per row. A pending cancel stops the pass before the
             ' next row, never in the middle of a ReadRow call.
             If worker.CancellationPending Then
                 e.Cancel = True
                 Exit Sub
             End If
-            If RowIsEnabled(row.Index) And RowIsReadable(row.Index) Then
+            If row.Index >= 0 AndAlso (RowIsEnabled(row.Index) And RowIsReadable(row.Index)) Then
                 Dim rr As ReadResult
                 ' The row being edited is not read. It gets the no-data text and a status asking
                 ' the user to leave the cell, so a timed read never lands in a cell that is being
@@ -589,9 +593,9 @@ Partial Public Class MainForm
             If mainDGV.SelectedRows.Count = 0 Then
                 'Add single row from right click:
                 Dim CX As Integer = mainDGV.HitTest(clickPoint.X, clickPoint.Y).RowIndex
-                ' HitTest returns -1 when the click missed every row. The > 0 test skips that case
-                ' and also row 0.
-                If CX > 0 Then mainDGV.Rows.Add(CopyRowWithValues(mainDGV.Rows(CX)))
+                ' HitTest returns -1 when the click missed every row; that case and the blank new
+                ' row are skipped.
+                If CX >= 0 AndAlso Not mainDGV.Rows(CX).IsNewRow Then mainDGV.Rows.Add(CopyRowWithValues(mainDGV.Rows(CX)))
             Else
                 ' SelectedRows is not in grid order, so rows are sorted by index to keep their
                 ' order when appended. Each Add raises RowsAdded, which marks the window changed

@@ -24,7 +24,7 @@ Partial Public Class MainForm
         'mainDGV.CurrentRow.Index is dependent on which cell is highlighted, so use selectedindex
         If mainDGV.SelectedRows.Count = 0 Then
             r = mainDGV.HitTest(clickPoint.X, clickPoint.Y).RowIndex
-            If r <= 0 Then Exit Sub 'cannot copy heading or newRow, and cannot duplicate BELOW row 0
+            If r < 0 OrElse mainDGV.Rows(r).IsNewRow Then Exit Sub 'cannot copy heading or newRow
             mainDGV.Rows.Insert(r + 1, CopyRowWithValues(mainDGV.Rows(r)))
         Else
 
@@ -646,13 +646,13 @@ Partial Public Class MainForm
     End Function
 
     Private Function TryConvertIntegerString_HandlesHexAndDecimal(ByVal stringValue As String, ByVal formatAsHex As Boolean) As String
-        Dim s As Short
+        Dim s As Integer
         Dim isInt As Boolean
         'handles a hex or decimal value
         If stringValue.Contains("0x") Then
-            isInt = Short.TryParse(Replace(stringValue, "0x", ""), NumberStyles.HexNumber, New CultureInfo("en-US"), s)
+            isInt = Integer.TryParse(Replace(stringValue, "0x", ""), NumberStyles.HexNumber, New CultureInfo("en-US"), s)
         Else
-            isInt = Short.TryParse(stringValue, s)
+            isInt = Integer.TryParse(stringValue, s)
         End If
 
         If isInt Then

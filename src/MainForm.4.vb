@@ -468,13 +468,17 @@ Partial Public Class MainForm
         loggingFrm.tbLogFileTitle.Text = theCOPFile.LogTitle
         loggingFrm.tbLogReadIntervalSec.Text = theCOPFile.LogRead_Interval_sec
 
+        Dim skippedRows As Integer = 0
         For Each col As Microsoft.VisualBasic.Collection In theCOPFile.DataRows
-            ' A row that throws while being added is skipped, and the remaining rows still load.
+            ' A row that throws while being added is skipped, the remaining rows still load, and
+            ' the user is told how many were skipped.
             Try
                 AddRowWithValues(col.Item(ColumnString(DGVColumns.Enabled)), col.Item(ColumnString(DGVColumns.Node)), col.Item(ColumnString(DGVColumns.Index)), col.Item(ColumnString(DGVColumns.SubIndex)), col.Item(ColumnString(DGVColumns.Description)), col.Item(ColumnString(DGVColumns.Type)), col.Item(ColumnString(DGVColumns.ByteOffset)), col.Item(ColumnString(DGVColumns.ReadFormat)), col.Item(ColumnString(DGVColumns.ReadData)), col.Item(ColumnString(DGVColumns.ReadStatus)), col.Item(ColumnString(DGVColumns.WriteData)), col.Item(ColumnString(DGVColumns.WriteStatus)), col.Item(ColumnString(DGVColumns.Access)), col.Item(ColumnString(DGVColumns.isHeading)), col.Item(ColumnString(DGVColumns.isHighlighted)), -1)
             Catch ex As Exception
+                skippedRows += 1
             End Try
         Next
+        If skippedRows > 0 Then MsgBox(skippedRows & " row(s) of " & fileAndPath & " could not be read and were skipped.", MsgBoxStyle.Exclamation, "CANOpener Error")
 
         ' Set PDO data from file
         BuildPDOList()

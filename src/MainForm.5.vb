@@ -180,21 +180,22 @@ Partial Public Class MainForm
             If numberOfReadLines > 1 Then
 
                 'The extra lines for read SDOs are very likely to contain one of the values below, so read lines until one of these 
-                'values is read
+                'values is read or the file ends
                 Dim valueList As New List(Of String)({"Signed-8", "Signed-16", "Signed-32", "Signed-64", "Unsigned-8", "Unsigned-16", "Unsigned-32", "Unsigned-64", _
                                                       "Float-32", "Double", "Byte Array"})
                 Do
                     sBytes = inFile.ReadLine
-                Loop Until valueList.Contains(sBytes)
+                Loop Until sBytes Is Nothing OrElse valueList.Contains(sBytes)
 
                 'Count the number of lines from this datatype line until the next datatype line is found, this is the number of lines for
                 'read SDOs followed by the write SDOs and then the extra lines
                 Do
                     ' The count ends on the next datatype line, so nExtraLinesForReadLines is the
-                    ' record length in lines, measured from one type line to the next.
+                    ' record length in lines, measured from one type line to the next (or to the end
+                    ' of the file).
                     sBytes = inFile.ReadLine
                     nExtraLinesForReadLines += 1
-                Loop Until valueList.Contains(sBytes)
+                Loop Until sBytes Is Nothing OrElse valueList.Contains(sBytes)
             End If
 
             'Close the file and reopen it to start from the beginning
@@ -283,8 +284,8 @@ Partial Public Class MainForm
                     sBitNumber = Split(sChannel, ",")(2)
                     'Get Data type
                     sDataType = QMAPTypeToDisplayString(Split(sChannel, ",")(3))
-                    'Get description
-                    sDesc = Split(sChannel, ",")(4)
+                    'Get description: the rest of the line, unquoted (the exporter quotes one with a comma)
+                    sDesc = Split(sChannel, ",", 5)(4).Trim(ControlChars.Quote)
                     AddRowWithValues(True, sIndex, sSubIndex, sBitNumber, sDesc, sDataType, 0, "Decimal", "", "", "", "", "RO", False, False, -1)
                 Catch ex2 As Exception
                 End Try
@@ -435,7 +436,7 @@ Partial Public Class MainForm
             ' This is the layout whose first four lines OpenCDLFile reads past.
             outfile.WriteLine("Version 2.00.008")
             Dim secs As Single = 1
-            Single.TryParse(loggingFrm.tbLogReadIntervalSec.Text, secs)
+            If Not Single.TryParse(loggingFrm.tbLogReadIntervalSec.Text, secs) Then secs = 1
             ' Seconds become whole milliseconds, for example 2.5 becomes 2500.
             outfile.WriteLine(CInt(secs * 1000))
             outfile.WriteLine(logFileName)

@@ -167,8 +167,8 @@ Class MultiVuDataFile : Implements IDisposable
     Dim MultiVuObj = Utils.MultiVu(True)
     If Not IsNothing(MultiVuObj) Then
       CallByName(MultiVuObj, "DisplayGraph", CallType.Method, 0, FileName)
+      Runtime.InteropServices.Marshal.ReleaseComObject(MultiVuObj) : MultiVuObj = Nothing
     End If
-    Runtime.InteropServices.Marshal.ReleaseComObject(MultiVuObj) : MultiVuObj = Nothing
   End Sub
 
   Public Sub OpenInMultiVu()
@@ -311,6 +311,7 @@ Class MultiVuDataFile : Implements IDisposable
           End If
         Next
 
+        HaveWrittenHeader = True
         Return
       End If
 
@@ -326,7 +327,7 @@ Class MultiVuDataFile : Implements IDisposable
 
     QuickWrite("[Header]")
     QuickWrite("; Copyright 1997-2011, PelroZo, Inc. All rights reserved.")
-    QuickWrite(String.Format("FILEOPENTIME, {0}, {1}", Utils.GetTimestamp(), DateTime.Now.ToString("M/d/yyyy, h:mm:ss tt")))
+    QuickWrite(String.Format(Globalization.CultureInfo.InvariantCulture, "FILEOPENTIME, {0}, {1}", Utils.GetTimestamp(), DateTime.Now.ToString("M/d/yyyy, h:mm:ss tt", Globalization.CultureInfo.InvariantCulture)))
     QuickWrite(String.Format("BYAPP, MultiVuDataFile VB.NET class (Rev {0})", Version))
     QuickWrite(String.Format("TITLE, {0}", Title))
     QuickWrite("DATATYPE, COMMENT,1")
@@ -408,10 +409,10 @@ Class MultiVuDataFile : Implements IDisposable
     End If
     If TypeOf Value Is Single Then
       ' "R" is a round-trip format, so parsing the written text gives back the same Single or
-      ' Double.
-      thisCol.Value = CType(Value, Single).ToString("R")
+      ' Double. The invariant culture keeps the decimal point a point, never a comma.
+      thisCol.Value = CType(Value, Single).ToString("R", Globalization.CultureInfo.InvariantCulture)
     ElseIf TypeOf Value Is Double Then
-      thisCol.Value = CType(Value, Double).ToString("R")
+      thisCol.Value = CType(Value, Double).ToString("R", Globalization.CultureInfo.InvariantCulture)
     Else
       thisCol.Value = Value
     End If

@@ -156,7 +156,7 @@ Public Class PDOToolsForm
         Else
             MsgBox("Enter valid values for the following:" & vbCrLf & _
                     "Node (1 - 63)" & vbCrLf & _
-                    "PDO Number (0x0 - 0xF)" & vbCrLf & _
+                    "PDO Number (0x1 - 0xF)" & vbCrLf & _
                     "COBID (0x180 - 0x57F)" & vbCrLf & _
                     "Mode (1 - 255)" & vbCrLf & _
                     "Inhibit time (0 - 65536)", MsgBoxStyle.Exclamation, "Invalid Input")
@@ -183,7 +183,7 @@ Public Class PDOToolsForm
                 MsgBox("Error while reading PDO configuration:" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "CANOpener Error")
             End Try
         Else
-            MsgBox("Enter valid Node (1 - 63) and PDO Number (0x0 - 0xF).", MsgBoxStyle.Exclamation, "Invalid Input")
+            MsgBox("Enter valid Node (1 - 63) and PDO Number (0x1 - 0xF).", MsgBoxStyle.Exclamation, "Invalid Input")
         End If
     End Sub
 
@@ -212,12 +212,12 @@ Public Class PDOToolsForm
 
     End Function
 
-    'Try parse a text box for hex PDONumber 0x0 - 0xF
+    'Try parse a text box for hex PDONumber 0x1 - 0xF
     'If successful, update textbox to show result of parsing
     'Return true if successful, false otherwise
     Private Function TryGetPDONumberFromTextBox(ByRef tb As TextBox, ByRef pdoNum As Byte) As Boolean
         If Byte.TryParse(Replace(tb.Text, "0x", ""), Globalization.NumberStyles.HexNumber, New System.Globalization.CultureInfo("en-US"), pdoNum) Then
-            If pdoNum >= 0 And pdoNum <= 15 Then
+            If pdoNum >= 1 And pdoNum <= 15 Then
                 tb.Text = "0x" + pdoNum.ToString("X1")
                 Return True
             End If
@@ -242,7 +242,7 @@ Public Class PDOToolsForm
         End If
 
         If Not success Then
-            MsgBox("Enter valid Node (1 - 63) and PDO Number (0x0 - 0xF). Note that not all Node and PDO Number combinations result in valid COBIDs.", MsgBoxStyle.Exclamation, "Invalid Input")
+            MsgBox("Enter valid Node (1 - 63) and PDO Number (0x1 - 0xF). Note that not all Node and PDO Number combinations result in valid COBIDs.", MsgBoxStyle.Exclamation, "Invalid Input")
 
             ' Clearing the COBID box keeps an older result from being read as the answer for the
             ' new inputs.

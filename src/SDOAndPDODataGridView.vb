@@ -42,7 +42,8 @@ Public Class SDOAndPDODataGridView
             Dim clientPoint As Point = Me.PointToClient(New Point(e.X, e.Y))  ' A Point is a value type
             Dim potentialNewPosition As DataGridView.HitTestInfo = Me.HitTest(clientPoint.X, clientPoint.Y)
             Dim fromRow As DataGridViewRow = CType(e.Data.GetData(GetType(DataGridViewRow)), DataGridViewRow)
-            If Not IsNothing(fromRow) Then
+            ' The uncommitted new row can't be removed, so a drag that began on it moves nothing.
+            If Not IsNothing(fromRow) AndAlso Not fromRow.IsNewRow Then
                 If potentialNewPosition.Type = DataGridViewHitTestType.None Then
                     ' The row is removed before being added again, since the grid cannot hold the
                     ' same row object twice.
@@ -55,8 +56,8 @@ Public Class SDOAndPDODataGridView
                     Me.Rows.RemoveAt(fromIndex)
                     ' RowIndex was taken before the removal. Example: moving row 1 onto row 3
                     ' leaves 0,2,3,R,4, so the row lands below the target. Moving row 3 onto row 1
-                    ' gives 0,R,1,2,4, above it.
-                    Me.Rows.Insert(potentialNewPosition.RowIndex, fromRow)
+                    ' gives 0,R,1,2,4, above it. A drop on the new row puts the row just above it.
+                    Me.Rows.Insert(If(Me.NewRowIndex < 0, potentialNewPosition.RowIndex, Math.Min(potentialNewPosition.RowIndex, Me.NewRowIndex)), fromRow)
                 End If
             End If
             executingRowMove = False
@@ -110,6 +111,8 @@ Public Class SDOAndPDODataGridView
             If Not dragRect.Contains(e.X, e.Y) Then
                 ' The row itself is the drag data that OnDragDrop reads back by type.
                 DoDragDrop(Rows(fromIndex), DragDropEffects.Move)
+                ' The drag has ended, also when it was cancelled or dropped elsewhere.
+                movingRow = False
             End If
         End If
         MyBase.OnMouseMove(e)

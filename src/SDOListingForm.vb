@@ -585,7 +585,7 @@ Public Class SDOListingForm
         ElseIf htmlSDOType.Contains("domain") Then
             Return "Byte Array"
         Else
-            Return 0
+            Return "Unknown"
         End If
 
     End Function

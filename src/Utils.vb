@@ -39,7 +39,7 @@ Friend Class Utils
             End If
             If Not IsNothing(key) Then
                 'The current MultiVu application is installed, try to get the path of its app
-                Dim multiVuAppPath As String = key.GetValue("").ToString()
+                Dim multiVuAppPath As String = key.GetValue("")
 
                 'Skip to the next application if the key value is not valid
                 If IsNothing(multiVuAppPath) Then Continue For

@@ -70,6 +70,25 @@ Public Class BusTests
                        Assert.Equal("Success", Cell(form, 0, C.ReadStatus))
                        form.mainDGV(C.ReadData, 0).Value = ""
                        Assert.True(UI.WaitFor(Function() Cell(form, 0, C.ReadData) = "4660"))
+                       ' Rows added while a pass runs don't end the pass.
+                       For n = 1 To 1000
+                           AddRow(form, True, "10", "0x6000", "0x1", "More", "Unsigned-16", "RO")
+                       Next
+                       Dim failure As Exception = Nothing
+                       Dim completed As ComponentModel.RunWorkerCompletedEventHandler = Sub(s, e) failure = If(failure, e.Error)
+                       AddHandler form.bgdWorkerForTimedRead.RunWorkerCompleted, completed
+                       Try
+                           UI.WaitFor(Function() Not form.bgdWorkerForTimedRead.IsBusy)
+                           Assert.True(UI.WaitFor(Function() form.bgdWorkerForTimedRead.IsBusy))
+                           Dim addUntil = DateTime.Now.AddSeconds(0.5)
+                           Do While DateTime.Now < addUntil
+                               AddRow(form, True, "10", "0x6000", "0x1", "Added", "Unsigned-16", "RO")
+                           Loop
+                           Assert.True(UI.WaitFor(Function() Not form.bgdWorkerForTimedRead.IsBusy))
+                           Assert.Null(failure)
+                       Finally
+                           RemoveHandler form.bgdWorkerForTimedRead.RunWorkerCompleted, completed
+                       End Try
                    Finally
                        form.OffToolStripMenuItem.PerformClick()
                    End Try
@@ -155,12 +174,22 @@ Public Class BusTests
                    UI.Pump(300)
                    AddRow(form, True, "11", "0x6000", "0x1", "Speed", "Unsigned-16", "RO")
                    Release(LogForm(form, file, "1"))
-                   form.btnAcquireOne.PerformClick()
-                   Assert.True(UI.WaitFor(Function() DataLines(file).Length = 2 AndAlso form.btnAcquireOne.Enabled))
+                   ' A decimal comma in the user's culture stays out of the file's fields.
+                   Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                   Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+                   Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+                   Try
+                       form.btnAcquireOne.PerformClick()
+                       Assert.True(UI.WaitFor(Function() DataLines(file).Length = 2 AndAlso form.btnAcquireOne.Enabled))
+                   Finally
+                       Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+                       Threading.Thread.CurrentThread.CurrentCulture = culture
+                   End Try
                    Assert.StartsWith("Logging to File: Off.", form.tbLogToFileStatus.Text)
                    UI.Pump(1500)
                    Assert.Equal(2, DataLines(file).Length)
-                   Assert.Matches("^,[^,]+,4660,$", DataLines(file)(1))
+                   Assert.Matches("^,[0-9.]+,4660,$", DataLines(file)(1))
+                   Assert.Single(IO.File.ReadAllLines(file), Function(l) Text.RegularExpressions.Regex.IsMatch(l, "^FILEOPENTIME, [0-9.]+, [0-9]+/[0-9]+/[0-9]+, "))
                End Sub)
     End Sub
 
@@ -412,7 +441,7 @@ Public Class BusTests
                            tools.btnNodeAndPDONumberFromCOBID.PerformClick()
                            Assert.Equal({"", ""}, {tools.tbNode.Text, tools.tbPDONum.Text})
                        Next
-                       Dim nodeMessage = "Invalid Input: Enter valid Node (1 - 63) and PDO Number (0x0 - 0xF). Note that not all Node and PDO Number combinations result in valid COBIDs."
+                       Dim nodeMessage = "Invalid Input: Enter valid Node (1 - 63) and PDO Number (0x1 - 0xF). Note that not all Node and PDO Number combinations result in valid COBIDs."
                        Dim cobidMessage = "Invalid Input: Enter valid COBID (0x180 - 0x57F). Note that not all COBIDs in this range are used in RENRIRIA."
                        Assert.Equal({nodeMessage, nodeMessage, cobidMessage, cobidMessage}, UI.Messages)
                    Finally
@@ -444,7 +473,7 @@ Public Class BusTests
                        Assert.StartsWith("Invalid Input: Enter valid values for the following:" & vbCrLf & "Node (1 - 63)", UI.Messages(0))
                        Assert.StartsWith("CANOpener Error: Error while reading PDO configuration:" & vbCrLf, UI.Messages(1))
                        Assert.StartsWith("CANOpener Error: Error while configuring PDO:" & vbCrLf, UI.Messages(2))
-                       Assert.Equal("Invalid Input: Enter valid Node (1 - 63) and PDO Number (0x0 - 0xF).", UI.Messages(3))
+                       Assert.Equal("Invalid Input: Enter valid Node (1 - 63) and PDO Number (0x1 - 0xF).", UI.Messages(3))
                    Finally
                        Release(tools)
                    End Try

@@ -221,6 +221,13 @@ Public Class FileTests
                    Choose(form.OpenToolStripMenuItem, bro)
                    Assert.Equal({"True|3|Temp|0x6000|0x1|Unsigned-16|0|RO|Decimal|f1|i1|||False|False",
                                  "True|3|Out|0x6001|0x0|Unsigned-32|0|WO|Decimal|||b1|w1|False|False"}, Rows(form))
+                   ' Records whose types name none of the datatype lines are read to the end of the file.
+                   File.WriteAllLines(bro, {"3", "Temp", "3", "0x6000", "1", "RD", "String", "f1", "i1",
+                                            "Name", "3", "0x1008", "0", "RD", "String", "f2", "i2"})
+                   form = UI.Main()
+                   Choose(form.OpenToolStripMenuItem, bro)
+                   Assert.Equal({"True|3|Temp|0x6000|0x1|String|0|RO|Decimal|f1|i1|||False|False",
+                                 "True|3|Name|0x1008|0x0|String|0|RO|Decimal|f2|i2|||False|False"}, Rows(form))
                    form = UI.Main()
                    Choose(form.OpenToolStripMenuItem, qmap)
                    Assert.Equal({"3|Temp|0x6000|0x1|Unsigned-16|RO", "3|Gain|0x2002|0x2|Float-64|RO", "3|Name|0x1008|0x0|Unknown|RO"}, Rows(form, {1, 2, 3, 4, 5, 7}))

@@ -287,6 +287,11 @@ Public Class GridTests
                        g.CurrentCell = g(C.ReadData, 0)
                        Assert.Equal({"True", "40", "typed", "0x3001", "0xB", "Signed-16", "0", "RO", "Hex"},
                                     (From col In Enumerable.Range(0, 9) Select CStr(g(col, 1).Value)).ToArray())
+                       ' Right-click Insert Copy Below on the blank new row copies nothing.
+                       g.ClearSelection()
+                       Dim onNewRow = g.GetCellDisplayRectangle(C.Description, g.NewRowIndex, False)
+                       UI.SetField(form, "clickPoint", New Point(onNewRow.X + 5, onNewRow.Y + 5))
+                       form.CopySelectedBelowToolStripMenuItem.PerformClick()
                        item.PerformClick()
                        Assert.False(g.AllowUserToAddRows Or CANOpener.My.MySettings.Default.AutomaticRowAddition Or item.Checked)
                        Assert.Equal(2, g.Rows.Count)
@@ -319,6 +324,19 @@ Public Class GridTests
                    drag(3, New Point(onRow2.X + 5, g.ColumnHeadersHeight \ 2))
                    Assert.Equal("r3,r1,r2,r0", Texts(g, C.Description))
                    Assert.False(g.executingRowMove)
+                   ' With Automatic Row Addition: a drop on the new row moves the row above it; the
+                   ' new row itself is not moved.
+                   form.AutomaticRowAdditionToolStripMenuItem.PerformClick()
+                   Try
+                       Dim onNewRow = g.GetCellDisplayRectangle(C.Description, g.NewRowIndex, False)
+                       drag(0, New Point(onNewRow.X + 5, onNewRow.Y + 5))
+                       Assert.Equal("r1,r2,r0,r3,", Texts(g, C.Description))
+                       drag(g.NewRowIndex, New Point(onRow2.X + 5, onRow2.Y + 5))
+                       Assert.Equal("r1,r2,r0,r3,", Texts(g, C.Description))
+                       Assert.False(g.executingRowMove)
+                   Finally
+                       form.AutomaticRowAdditionToolStripMenuItem.PerformClick()
+                   End Try
                End Sub)
     End Sub
 
