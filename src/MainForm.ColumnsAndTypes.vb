@@ -62,7 +62,7 @@ Partial Public Class MainForm
     End Enum
 
     Private Const ColEnable As Integer = DGVColumns.Enabled
-    Private Const ColEDS As Integer = DGVColumns.Node
+    Private Const ColNode As Integer = DGVColumns.Node
     Private Const ColDescription As Integer = DGVColumns.Description
     Private Const ColIndex As Integer = DGVColumns.Index
     Private Const ColSubindex As Integer = DGVColumns.SubIndex
@@ -76,8 +76,8 @@ Partial Public Class MainForm
     Private Const ColWriteData As Integer = DGVColumns.WriteData
     Private Const ColWriteSubmit As Integer = DGVColumns.WriteButton
     Private Const ColWriteStatus As Integer = DGVColumns.WriteStatus
-    Private Const ColReadRequested As Integer = DGVColumns.ReadAge
-    Private Const ColWriteRequested As Integer = DGVColumns.WriteAge
+    Private Const ColReadAge As Integer = DGVColumns.ReadAge
+    Private Const ColWriteAge As Integer = DGVColumns.WriteAge
     Private Const ColHeader As Integer = DGVColumns.isHeading
     Private Const ColHighlight As Integer = DGVColumns.isHighlighted
 

@@ -364,7 +364,7 @@ Partial Public Class MainForm
 #Region "Export to QMAP File Action"
 
     Private Function RowIsQMAPCompatible(ByVal rowIndex As Short) As Boolean
-        Return RowIsReadable(rowIndex) And mainDGV.Item(5, rowIndex).Value <> "String" And mainDGV.Item(5, rowIndex).Value <> "Byte Array"
+        Return RowIsReadable(rowIndex) And mainDGV.Item(ColType, rowIndex).Value <> "String" And mainDGV.Item(ColType, rowIndex).Value <> "Byte Array"
     End Function
 
     Private Function QMAPFormattedDescription(ByVal description As String) As String
@@ -394,9 +394,9 @@ Partial Public Class MainForm
             Dim cIndex As Integer = 1
             For Each r As DataGridViewRow In mainDGV.Rows
                 If RowIsQMAPCompatible(r.Index) Then
-                    ' Fields are written as column 1 (node), column 3 (index), column 4
-                    ' (sub-index), the QMAP type and the description from column 2.
-                    outfile.WriteLine(String.Join(",", New String() {"Channel" & cIndex & "=" & r.Cells(1).Value, r.Cells(3).Value, r.Cells(4).Value, DisplayTypeToQMAPType(r.Cells(5).Value), QMAPFormattedDescription(r.Cells(2).Value)}))
+                    ' Fields are written as the node, index and sub-index columns, the QMAP
+                    ' type and the description.
+                    outfile.WriteLine(String.Join(",", New String() {"Channel" & cIndex & "=" & r.Cells(ColNode).Value, r.Cells(ColIndex).Value, r.Cells(ColSubindex).Value, DisplayTypeToQMAPType(r.Cells(ColType).Value), QMAPFormattedDescription(r.Cells(ColDescription).Value)}))
                     cIndex += 1
                 End If
             Next
@@ -449,21 +449,21 @@ Partial Public Class MainForm
             outfile.WriteLine(readCount)
             For Each R As DataGridViewRow In mainDGV.Rows
                 If RowIsReadable(R.Index) Then
-                    outfile.WriteLine(R.Cells(1).Value)
-                    outfile.WriteLine(R.Cells(2).Value)
-                    outfile.WriteLine(R.Cells(3).Value)
-                    outfile.WriteLine(R.Cells(4).Value)
-                    outfile.WriteLine(DisplayTypeToCANDataLoggerType(R.Cells(5).Value))
-                    outfile.WriteLine(R.Cells(9).Value)
-                    outfile.WriteLine(R.Cells(10).Value)
-                    ' Column 0 is written as 1 or 0, which the importer reads back as its
+                    outfile.WriteLine(R.Cells(ColNode).Value)
+                    outfile.WriteLine(R.Cells(ColDescription).Value)
+                    outfile.WriteLine(R.Cells(ColIndex).Value)
+                    outfile.WriteLine(R.Cells(ColSubindex).Value)
+                    outfile.WriteLine(DisplayTypeToCANDataLoggerType(R.Cells(ColType).Value))
+                    outfile.WriteLine(R.Cells(ColReadData).Value)
+                    outfile.WriteLine(R.Cells(ColReadStatus).Value)
+                    ' The Enabled column is written as 1 or 0, which the importer reads back as its
                     ' flag-supported line.
-                    If R.Cells(0).Value = True Then
+                    If R.Cells(ColEnable).Value = True Then
                         outfile.WriteLine(1)
                     Else
                         outfile.WriteLine(0)
                     End If
-                    outfile.WriteLine(R.Cells(8).Value)
+                    outfile.WriteLine(R.Cells(ColFormat).Value)
                 End If
             Next
 
@@ -477,13 +477,13 @@ Partial Public Class MainForm
             If writeCount > 0 Then
                 For Each R As DataGridViewRow In mainDGV.Rows
                     If RowIsWriteable(R.Index) Then
-                        outfile.WriteLine(R.Cells(1).Value)
-                        outfile.WriteLine(R.Cells(2).Value)
-                        outfile.WriteLine(R.Cells(12).Value)
-                        outfile.WriteLine(R.Cells(3).Value)
-                        outfile.WriteLine(R.Cells(4).Value)
-                        outfile.WriteLine(DisplayTypeToCANDataLoggerType(R.Cells(5).Value))
-                        outfile.WriteLine(R.Cells(14).Value)
+                        outfile.WriteLine(R.Cells(ColNode).Value)
+                        outfile.WriteLine(R.Cells(ColDescription).Value)
+                        outfile.WriteLine(R.Cells(ColWriteData).Value)
+                        outfile.WriteLine(R.Cells(ColIndex).Value)
+                        outfile.WriteLine(R.Cells(ColSubindex).Value)
+                        outfile.WriteLine(DisplayTypeToCANDataLoggerType(R.Cells(ColType).Value))
+                        outfile.WriteLine(R.Cells(ColWriteStatus).Value)
                     End If
                 Next
             End If
@@ -508,9 +508,9 @@ Partial Public Class MainForm
         ' Validation is skipped while a row is being moved.
         If mainDGV.executingRowMove Then Exit Sub
         ' Access is applied before validation because the checks below depend on the row's access
-        ' value in column 7.
-        SetRowForAccess(rowIndex, mainDGV.Rows(rowIndex).Cells(7).Value)
-        If mainDGV.Rows(rowIndex).Cells(7).Value = "PPMS" Then 'If this is a GPIB SDo
+        ' value in the access column.
+        SetRowForAccess(rowIndex, mainDGV.Rows(rowIndex).Cells(ColAccess).Value)
+        If mainDGV.Rows(rowIndex).Cells(ColAccess).Value = "PPMS" Then 'If this is a GPIB SDo
             ValidateGPIBRow(rowIndex)
         Else
             ValidateSDOorPDORow(rowIndex)
@@ -523,55 +523,55 @@ Partial Public Class MainForm
             ' so no value carries over from another row.
             Static sValue As String
             Static cellStyle As DataGridViewCellStyle
-            ' Column 19 chooses the highlight style for cells that pass their check.
-            If .Cells(19).Value Then
+            ' The highlight column chooses the highlight style for cells that pass their check.
+            If .Cells(ColHighlight).Value Then
                 cellStyle = highlightStyle
             Else
                 cellStyle = normalStyle
             End If
-            ' When column 18 is set, the type combo is left as it is and none of the checks below
-            ' run.
-            If Not .Cells(18).Value Then
-                With CType(.Cells(5), DataGridViewComboBoxCell)
+            ' When the heading flag is set, the type combo is left as it is and none of the checks
+            ' below run.
+            If Not .Cells(ColHeader).Value Then
+                With CType(.Cells(ColType), DataGridViewComboBoxCell)
                     .ReadOnly = False
                     .DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
                 End With
             End If
-            ' Column 15 starts True and any failed check sets it to False.
-            .Cells(15).Value = True
-            If Not CBool(.Cells(18).Value) Then
+            ' The Valid column starts True and any failed check sets it to False.
+            .Cells(DGVColumns.Valid).Value = True
+            If Not CBool(.Cells(ColHeader).Value) Then
                 Static node As Integer
-                sValue = .Cells(1).Value
+                sValue = .Cells(ColNode).Value
                 Static IsValidFormat As Boolean
                 IsValidFormat = False
                 If sValue IsNot Nothing Then
                     ' The node must be a decimal number from 1 to 127.
                     If Short.TryParse(sValue, node) AndAlso node >= 1 And node <= 127 Then
-                        .Cells(1).Style = cellStyle
+                        .Cells(ColNode).Style = cellStyle
                         IsValidFormat = True
                     End If
                 End If
                 If Not IsValidFormat Then
-                    .Cells(1).Style = errorStyle
-                    .Cells(15).Value = False
+                    .Cells(ColNode).Style = errorStyle
+                    .Cells(DGVColumns.Valid).Value = False
                 End If
-                sValue = .Cells(6).Value
+                sValue = .Cells(ColByteOffset).Value
                 IsValidFormat = False
                 Static datasize As Byte
-                ' Column 6 accepts any decimal value from 0 to 255.
+                ' The byte offset accepts any decimal value from 0 to 255.
                 If sValue IsNot Nothing AndAlso Byte.TryParse(sValue, datasize) Then 'Just check to make formatting, not validation, is okay. 
-                    .Cells(6).Style = cellStyle
+                    .Cells(ColByteOffset).Style = cellStyle
                     IsValidFormat = True
                 End If
                 If Not IsValidFormat Then
-                    .Cells(6).Style = errorStyle
-                    .Cells(15).Value = False
+                    .Cells(ColByteOffset).Style = errorStyle
+                    .Cells(DGVColumns.Valid).Value = False
                 End If
                 Static index As Short
-                sValue = .Cells(3).Value
+                sValue = .Cells(ColIndex).Value
                 IsValidFormat = False
                 If sValue IsNot Nothing Then
-                    If .Cells(7).Value = "PDO" Then
+                    If .Cells(ColAccess).Value = "PDO" Then
                         Static bitNumber As Byte
                         ' For a PDO, column 3 is a hex bit number from 0 to F, rewritten as "0x"
                         ' plus one digit. For example, "0xa" becomes "0xA". All "0x" prefixes are
@@ -581,8 +581,8 @@ Partial Public Class MainForm
                                          New System.Globalization.CultureInfo("en-US"),
                                          bitNumber) AndAlso
                                          (bitNumber >= 0) And (bitNumber <= 15) Then
-                            .Cells(3).Value = "0x" & bitNumber.ToString("X1")
-                            .Cells(3).Style = cellStyle
+                            .Cells(ColIndex).Value = "0x" & bitNumber.ToString("X1")
+                            .Cells(ColIndex).Style = cellStyle
                             IsValidFormat = True
                         End If
                     ElseIf Short.TryParse(Replace(sValue.ToLower, "0x", ""),
@@ -591,21 +591,21 @@ Partial Public Class MainForm
                                       index) Then
                         ' Rewrites the index as four hex digits, for example "1a" becomes
                         ' "0x001A".
-                        .Cells(3).Value = "0x" & index.ToString("X4")
-                        .Cells(3).Style = cellStyle
+                        .Cells(ColIndex).Value = "0x" & index.ToString("X4")
+                        .Cells(ColIndex).Style = cellStyle
                         IsValidFormat = True
                     End If
                 End If
                 If Not IsValidFormat Then
-                    .Cells(3).Style = errorStyle
-                    .Cells(15).Value = False
+                    .Cells(ColIndex).Style = errorStyle
+                    .Cells(DGVColumns.Valid).Value = False
                 End If
                 ' A PDO does not use a sub-index, so that cell is shown disabled and not checked.
-                If .Cells(7).Value = "PDO" Then
-                    .Cells(4).Style = disabledStyle
+                If .Cells(ColAccess).Value = "PDO" Then
+                    .Cells(ColSubindex).Style = disabledStyle
                 Else
                     Static subindex As Byte
-                    sValue = .Cells(4).Value
+                    sValue = .Cells(ColSubindex).Value
                     IsValidFormat = False
                     If sValue IsNot Nothing AndAlso Byte.TryParse(Replace(sValue.ToLower, "0x", ""),
                                         System.Globalization.NumberStyles.HexNumber,
@@ -613,13 +613,13 @@ Partial Public Class MainForm
                                         subindex) Then
                         ' The sub-index is written without padding, for example "0x01" becomes
                         ' "0x1".
-                        .Cells(4).Value = "0x" & subindex.ToString("X")
-                        .Cells(4).Style = cellStyle
+                        .Cells(ColSubindex).Value = "0x" & subindex.ToString("X")
+                        .Cells(ColSubindex).Style = cellStyle
                         IsValidFormat = True
                     End If
                     If Not IsValidFormat Then
-                        .Cells(4).Style = errorStyle
-                        .Cells(15).Value = False
+                        .Cells(ColSubindex).Style = errorStyle
+                        .Cells(DGVColumns.Valid).Value = False
                     End If
                 End If
             End If
@@ -629,28 +629,28 @@ Partial Public Class MainForm
     Private Sub ValidateGPIBRow(ByVal rowIndex As Integer)
         With mainDGV.Rows(rowIndex)
             ' PPMS rows are always of type String, and the type cell is locked.
-            With CType(.Cells(5), DataGridViewComboBoxCell)
+            With CType(.Cells(ColType), DataGridViewComboBoxCell)
                 .Value = "String"
                 .ReadOnly = True
                 .DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
             End With
-            .Cells(15).Value = True
-            If Not CBool(.Cells(18).Value) Then
+            .Cells(DGVColumns.Valid).Value = True
+            If Not CBool(.Cells(ColHeader).Value) Then
                 Static extent As Byte
                 Static sValue As String
-                sValue = .Cells(3).Value
+                sValue = .Cells(ColIndex).Value
                 Static IsValidFormat As Boolean
                 IsValidFormat = False
                 If sValue IsNot Nothing Then
-                    ' Column 3 must be a decimal value from 0 to 255.
+                    ' The index column must be a decimal value from 0 to 255.
                     If Byte.TryParse(sValue, extent) Then
-                        .Cells(3).Style = If(mainDGV.Item(19, rowIndex).Value, highlightStyle, normalStyle)
+                        .Cells(ColIndex).Style = If(mainDGV.Item(ColHighlight, rowIndex).Value, highlightStyle, normalStyle)
                         IsValidFormat = True
                     End If
                 End If
                 If Not IsValidFormat Then
-                    .Cells(3).Style = errorStyle
-                    .Cells(15).Value = False
+                    .Cells(ColIndex).Style = errorStyle
+                    .Cells(DGVColumns.Valid).Value = False
                 End If
             End If
         End With
@@ -662,8 +662,8 @@ Partial Public Class MainForm
 
     Private Sub HandleCellEdits(ByVal CommitEdits As Boolean, Optional ByVal CommitDescriptionEdits As Boolean = False)
         ' Acts only on a dirty cell. The description column is handled only when
-        ' CommitDescriptionEdits is True, and column 12 never is.
-        If mainDGV.RowCount > 0 AndAlso mainDGV.IsCurrentCellDirty AndAlso (Not mainDGV.CurrentCell.ColumnIndex = 2 Or CommitDescriptionEdits) AndAlso mainDGV.CurrentCell.ColumnIndex <> 12 Then
+        ' CommitDescriptionEdits is True, and the write data column never is.
+        If mainDGV.RowCount > 0 AndAlso mainDGV.IsCurrentCellDirty AndAlso (Not mainDGV.CurrentCell.ColumnIndex = ColDescription Or CommitDescriptionEdits) AndAlso mainDGV.CurrentCell.ColumnIndex <> ColWriteData Then
             If CommitEdits Then
                 mainDGV.CommitEdit(DataGridViewDataErrorContexts.Commit)
                 mainDGV.CurrentCell.Selected = False

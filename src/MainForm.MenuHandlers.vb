@@ -95,7 +95,7 @@ Partial Public Class MainForm
     '=====                                Main DataGridView (mainDGV) Code            =====
     '======================================================================================
     Private Sub mainDGV_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mainDGV.KeyDown
-        If e.KeyCode = Keys.Enter AndAlso e.Modifiers = 0 Then
+        If e.KeyCode = Keys.Enter AndAlso e.Modifiers = Keys.None Then
             ReadSelectedRowsAndDisplayResults()
             e.Handled = True
 
@@ -282,7 +282,7 @@ Partial Public Class MainForm
                     Me.BeginInvoke(New EventArgsDelegate(AddressOf OnSDOReadCompleted), New CANReadEventArgs(row.Index, result))
 
                     'PDODict contains byteInfo (which needs to be read and recorded) or No pdoData (in which case don't waste time looking)
-                ElseIf row.Cells(7).Value = "PDO" And logOnInterval And row.Cells(15).Value = True Then 'log column value is set to TRUE/FALSE elsewhere; don't need IsDbNull
+                ElseIf row.Cells(ColAccess).Value = "PDO" And logOnInterval And row.Cells(DGVColumns.Valid).Value = True Then 'log column value is set to TRUE/FALSE elsewhere; don't need IsDbNull
                     Dim pdo As PDOData = requestedPDOs.Item(NodeFromRow(row.Index), IndexFromRow(row.Index))
                     If pdo IsNot Nothing AndAlso pdo.fresh Then
 
@@ -323,22 +323,22 @@ Partial Public Class MainForm
 
         Dim reading As Short
         For Each r As DataGridViewRow In mainDGV.Rows
-            If CBool(r.Cells(18).Value) = False Then
+            If CBool(r.Cells(ColHeader).Value) = False Then
                 'ignore copybrowser indicators/buttons
 
-                Dim access As String = CStr(r.Cells(7).Value)
+                Dim access As String = CStr(r.Cells(ColAccess).Value)
                 Select Case access
                     Case "WO"
                         'nothing to update in Read column; all writes know their own value
                     Case Else
-                        With r.Cells(16)
+                        With r.Cells(ColReadAge)
                             If Short.TryParse(.Value, reading) Then
                                 If reading < MAX_STROBE Then
 
                                     reading = reading + 1
                                     .Value = reading
                                     If reading = MAX_STROBE Then
-                                        r.Cells(10).Style = If(CBool(r.Cells(19).Value), highlightStyle, normalStyle)
+                                        r.Cells(ColReadStatus).Style = If(CBool(r.Cells(ColHighlight).Value), highlightStyle, normalStyle)
                                     End If
                                 End If
                             End If
@@ -350,13 +350,13 @@ Partial Public Class MainForm
                         'nothing to update in Write column
 
                     Case "RW", "WO"
-                        With r.Cells(17)
+                        With r.Cells(ColWriteAge)
                             If Short.TryParse(.Value, reading) Then
                                 If reading < MAX_STROBE Then
                                     reading += 1
                                     .Value = reading
                                     If reading = MAX_STROBE Then
-                                        r.Cells(14).Style = If(CBool(r.Cells(19).Value), highlightStyle, normalStyle)
+                                        r.Cells(ColWriteStatus).Style = If(CBool(r.Cells(ColHighlight).Value), highlightStyle, normalStyle)
                                     End If
                                 End If
                             End If
@@ -474,13 +474,13 @@ Partial Public Class MainForm
         End If
 
         Dim singleRow As Integer = mainDGV.SelectedRows(0).Index
-        If mainDGV.Rows(singleRow).Cells(15).Value = "True" Then
-            Select Case CStr(mainDGV.Rows(singleRow).Cells(7).Value)
+        If mainDGV.Rows(singleRow).Cells(DGVColumns.Valid).Value = "True" Then
+            Select Case CStr(mainDGV.Rows(singleRow).Cells(ColAccess).Value)
                 Case "RO", "RW"
                     Dim s As New StringBuilder
-                    s.Append(mainDGV.Rows(singleRow).Cells(2).Value.ToString)
+                    s.Append(mainDGV.Rows(singleRow).Cells(ColDescription).Value.ToString)
                     s.Append(" (SDO ")
-                    s.Append(String.Join(".", New String() {NodeFromRow(singleRow), Replace(mainDGV.Rows(singleRow).Cells(3).Value, "0x", ""), Replace(mainDGV.Rows(singleRow).Cells(4).Value, "0x", "")}))
+                    s.Append(String.Join(".", New String() {NodeFromRow(singleRow), Replace(mainDGV.Rows(singleRow).Cells(ColIndex).Value, "0x", ""), Replace(mainDGV.Rows(singleRow).Cells(ColSubindex).Value, "0x", "")}))
                     s.Append(")")
                     Dim frm As New LargeDisplay(s.ToString, NodeFromRow(singleRow), IndexFromRow(singleRow), SubIndexFromRow(singleRow), CANTypeFromRow(singleRow), ByteOffsetFromRow(singleRow))
                     frm.Show(Me)
@@ -508,25 +508,25 @@ Partial Public Class MainForm
         Dim newRowForFile As New List(Of String)
 
         For Each row As DataGridViewRow In pdoRows
-            If row.Cells(15).Value = True AndAlso NodeFromRow(row.Index) = pdo.nodeID AndAlso IndexFromRow(row.Index) = pdo.pdoNum Then
+            If row.Cells(DGVColumns.Valid).Value = True AndAlso NodeFromRow(row.Index) = pdo.nodeID AndAlso IndexFromRow(row.Index) = pdo.pdoNum Then
                 Dim value As Object
                 Try                 'value was not null -- read into grid
-                    With row.Cells(9)
+                    With row.Cells(ColReadData)
                         value = can.GetValueFromDomain(pdo.byteData, ByteOffsetFromRow(row.Index), CANTypeFromRow(row.Index), pdo.length, False)
                         .Value = DisplayStringFromValue(value, row.Index)
                     End With
-                    row.Cells(10).Value = "Success"
+                    row.Cells(ColReadStatus).Value = "Success"
                     If writeToFile Then
                         newRowForFile.Add(DataFileKeyFromRow(row.Index))
-                        newRowForFile.Add(row.Cells(9).Value)
+                        newRowForFile.Add(row.Cells(ColReadData).Value)
                     End If
                 Catch ex As CANException
-                    row.Cells(9).Value = ""
-                    row.Cells(10).Value = ex.Message
+                    row.Cells(ColReadData).Value = ""
+                    row.Cells(ColReadStatus).Value = ex.Message
                 End Try
 
-                mainDGV.Rows(row.Index).Cells(16).Value = 0
-                mainDGV.Rows(row.Index).Cells(10).Style = If(CBool(row.Cells(19).Value), boldHighlightStyle, boldStyle)
+                mainDGV.Rows(row.Index).Cells(ColReadAge).Value = 0
+                mainDGV.Rows(row.Index).Cells(ColReadStatus).Style = If(CBool(row.Cells(ColHighlight).Value), boldHighlightStyle, boldStyle)
             End If
 
         Next row
@@ -604,7 +604,7 @@ Partial Public Class MainForm
             dt = canDataLoggerType
         End If
 
-        Dim cb As DataGridViewComboBoxColumn = CType(mainDGV.Columns(5), DataGridViewComboBoxColumn)
+        Dim cb As DataGridViewComboBoxColumn = CType(mainDGV.Columns(ColType), DataGridViewComboBoxColumn)
         If Not cb.Items.Contains(dt) Then dt = "Unknown"
 
         Return dt
@@ -628,7 +628,7 @@ Partial Public Class MainForm
         End Select
 
         'check that type is in DGV drop-down; use Unknown if not
-        Dim cb As DataGridViewComboBoxColumn = CType(mainDGV.Columns(5), DataGridViewComboBoxColumn)
+        Dim cb As DataGridViewComboBoxColumn = CType(mainDGV.Columns(ColType), DataGridViewComboBoxColumn)
         If Not cb.Items.Contains(dt) Then dt = "Unknown"
 
         Return dt

@@ -12,10 +12,10 @@ Partial Public Class MainForm
 
         ' The validity flag is stored as the string "True", matching SetDefaultCellValues. Rows
         ' with any other value are never sent to a device.
-        If row.Cells(15).Value = "True" Then
+        If row.Cells(DGVColumns.Valid).Value = "True" Then
             ' Rows whose access is "PPMS" go to the instrument controller instead of the CAN bus.
             ' The index column is used as its parameter number and must fit in a byte.
-            If row.Cells(7).Value <> "PPMS" Then
+            If row.Cells(ColAccess).Value <> "PPMS" Then
                 Try
                     Dim Value As Object = can.ReadSDO(NodeFromRow(rowIndex), IndexFromRow(rowIndex), SubIndexFromRow(rowIndex), CANTypeFromRow(rowIndex), ByteOffsetFromRow(rowIndex))
                     result.value = DisplayStringFromValue(Value, rowIndex)
@@ -53,16 +53,16 @@ Partial Public Class MainForm
 
         ' Update the DataGridView if necessary
         Try
-            mainDGV.Rows(index).Cells(9).Value = result.value
-            mainDGV.Rows(index).Cells(10).Value = result.status
+            mainDGV.Rows(index).Cells(ColReadData).Value = result.value
+            mainDGV.Rows(index).Cells(ColReadStatus).Value = result.status
             If BoldStatusOnReadAndWriteToolStripMenuItem.Checked = True Then
-                mainDGV.Rows(index).Cells(16).Value = 0
+                mainDGV.Rows(index).Cells(ColReadAge).Value = 0
                 ' Highlighted rows get the bold highlight style so the bolding does not remove
                 ' their highlight.
-                If mainDGV(19, index).Value = True Then
-                    mainDGV.Rows(index).Cells(10).Style = boldHighlightStyle
+                If mainDGV(ColHighlight, index).Value = True Then
+                    mainDGV.Rows(index).Cells(ColReadStatus).Style = boldHighlightStyle
                 Else
-                    mainDGV.Rows(index).Cells(10).Style = boldStyle
+                    mainDGV.Rows(index).Cells(ColReadStatus).Style = boldStyle
                 End If
             End If
         Catch e As ArgumentOutOfRangeException ' occurs if mainDGV.rows(index) doesn't exist, which occurs if dgv is cleared (e.g. by opening a file or resetting display) between an async read call and ReadCompleted
@@ -108,15 +108,15 @@ Partial Public Class MainForm
         Dim DGVRow As DataGridViewRow = mainDGV.Rows(rowIndex)
 
         ' Unknown and byte-array types are always shown as hex, whatever the chosen format.
-        If DGVRow.Cells(5).Value = "Unknown" _
-            Or DGVRow.Cells(5).Value = "Byte Array" _
-            Or DGVRow.Cells(8).Value = "Hex" Then
+        If DGVRow.Cells(ColType).Value = "Unknown" _
+            Or DGVRow.Cells(ColType).Value = "Byte Array" _
+            Or DGVRow.Cells(ColFormat).Value = "Hex" Then
             valueString = HexStringFromValue(value, CANTypeFromRow(rowIndex))
-        ElseIf DGVRow.Cells(5).Value = "Float-32" Then
+        ElseIf DGVRow.Cells(ColType).Value = "Float-32" Then
             ' The "R" round-trip format prints enough digits for the text to parse back to the
             ' same float.
             valueString = CType(value, Single).ToString("R")
-        ElseIf DGVRow.Cells(5).Value = "Float-64" Then
+        ElseIf DGVRow.Cells(ColType).Value = "Float-64" Then
             valueString = CType(value, Double).ToString("R")
         Else
             valueString = value
@@ -163,14 +163,14 @@ Partial Public Class MainForm
         mainDGV.EndEdit()
 
         If RowIsWriteable(rowIndex) Then
-            mainDGV.Rows(rowIndex).Cells(14).Value = WriteRow(rowIndex)
+            mainDGV.Rows(rowIndex).Cells(ColWriteStatus).Value = WriteRow(rowIndex)
             If BoldStatusOnReadAndWriteToolStripMenuItem.Checked = True Then
-                If mainDGV(19, rowIndex).Value = True Then
-                    mainDGV.Rows(rowIndex).Cells(14).Style = boldHighlightStyle
+                If mainDGV(ColHighlight, rowIndex).Value = True Then
+                    mainDGV.Rows(rowIndex).Cells(ColWriteStatus).Style = boldHighlightStyle
                 Else
-                    mainDGV.Rows(rowIndex).Cells(14).Style = boldStyle
+                    mainDGV.Rows(rowIndex).Cells(ColWriteStatus).Style = boldStyle
                 End If
-                mainDGV.Rows(rowIndex).Cells(17).Value = 0
+                mainDGV.Rows(rowIndex).Cells(ColWriteAge).Value = 0
             End If
         End If
 
@@ -178,12 +178,12 @@ Partial Public Class MainForm
 
     Private Function WriteRow(ByVal rowIndex As Integer) As String
 
-        If mainDGV.Rows(rowIndex).Cells(15).Value Then
+        If mainDGV.Rows(rowIndex).Cells(DGVColumns.Valid).Value Then
 
             ' Replace turns a "0x" prefix into "&H" so the VB conversions below parse hex, e.g.
             ' "0x1F" becomes "&H1F" and then 31. Replace returns Nothing for an empty or missing
             ' cell, so the next check also catches a blank input.
-            Dim valueString As String = Replace(mainDGV.Rows(rowIndex).Cells(12).Value, "0x", "&H")
+            Dim valueString As String = Replace(mainDGV.Rows(rowIndex).Cells(ColWriteData).Value, "0x", "&H")
             ' The error string is shown as the write status.
             If IsNothing(valueString) Then Return "Error: no input value"
 
@@ -254,10 +254,10 @@ Partial Public Class MainForm
 
     Private Function RowIsReadable(ByVal row As Integer) As Boolean
 
-        Dim access As String = mainDGV(7, row).Value
-        ' PPMS rows count as readable but not writeable. Rows with column 18 set are never read or
+        Dim access As String = mainDGV(ColAccess, row).Value
+        ' PPMS rows count as readable but not writeable. Heading rows are never read or
         ' written.
-        If (access = "RO" Or access = "RW" Or access = "PPMS") And Not mainDGV(18, row).Value Then
+        If (access = "RO" Or access = "RW" Or access = "PPMS") And Not mainDGV(ColHeader, row).Value Then
             Return True
         Else
             Return False
@@ -268,7 +268,7 @@ Partial Public Class MainForm
     Private Function RowIsWriteable(ByVal row As Integer) As Boolean
 
         ' The access value must be exactly "WO" or "RW"; PPMS rows are not writeable.
-        If (mainDGV(7, row).Value = "WO" Or mainDGV(7, row).Value = "RW") And Not mainDGV(18, row).Value Then
+        If (mainDGV(ColAccess, row).Value = "WO" Or mainDGV(ColAccess, row).Value = "RW") And Not mainDGV(ColHeader, row).Value Then
             Return True
         Else
             Return False
@@ -278,32 +278,32 @@ Partial Public Class MainForm
 
     Private Function RowIsEnabled(ByVal row As Integer) As Boolean
 
-        If mainDGV(0, row).Value = True Then Return True Else Return False
+        If mainDGV(ColEnable, row).Value = True Then Return True Else Return False
 
     End Function
 
     ' row value accessors
     Private Function NodeFromRow(ByVal row As Integer) As Long
 
-        Return mainDGV.Rows(row).Cells(1).Value
+        Return mainDGV.Rows(row).Cells(ColNode).Value
 
     End Function
     Private Function IndexFromRow(ByVal row As Integer) As Long
 
         ' After the prefix swap the string converts implicitly to Long, e.g. "0x1008" becomes
         ' "&H1008", which is 4104. A plain decimal string also works.
-        Return Replace(mainDGV.Rows(row).Cells(3).Value, "0x", "&H")
+        Return Replace(mainDGV.Rows(row).Cells(ColIndex).Value, "0x", "&H")
 
     End Function
     Private Function SubIndexFromRow(ByVal row As Integer) As Long
 
-        Return Replace(mainDGV.Rows(row).Cells(4).Value, "0x", "&H")
+        Return Replace(mainDGV.Rows(row).Cells(ColSubindex).Value, "0x", "&H")
 
     End Function
     Private Function CANTypeFromRow(ByVal row As Integer) As TCanType
         ' These texts must match the type column's display strings exactly. Any other text,
         ' including an empty cell, maps to unknown.
-        Select Case mainDGV.Rows(row).Cells(5).Value
+        Select Case mainDGV.Rows(row).Cells(ColType).Value
             Case "Unsigned-8"
                 Return TCanType.U8
             Case "Unsigned-16"
@@ -334,14 +334,14 @@ Partial Public Class MainForm
     End Function
     Private Function ByteOffsetFromRow(ByVal rowIndex As Integer) As Byte
 
-        Return mainDGV.Rows(rowIndex).Cells(6).Value
+        Return mainDGV.Rows(rowIndex).Cells(ColByteOffset).Value
 
     End Function
     Private Function DataFileKeyFromRow(ByVal rowIndex As Integer) As String
 
-        ' The row index is appended so that rows sharing the same column 2 text still get distinct
+        ' The row index is appended so that rows sharing the same description still get distinct
         ' keys, e.g. "Module Name_3".
-        Return mainDGV.Rows(rowIndex).Cells(2).Value & "_" & rowIndex
+        Return mainDGV.Rows(rowIndex).Cells(ColDescription).Value & "_" & rowIndex
 
     End Function
     ' Returns a datagridviewrow that is a copy of sourceRow (setting the values of the copy to the values of the original)
@@ -362,24 +362,24 @@ Partial Public Class MainForm
 
         With row
 
-            .Cells(0).Value = True
-            .Cells(1).Value = 3
-            .Cells(2).Value = "Module Name"
-            .Cells(3).Value = "0x1008"
-            .Cells(4).Value = "0x0"
-            .Cells(5).Value = CanTypeToDisplayString(TCanType.STR)
-            .Cells(6).Value = 0
-            .Cells(7).Value = "RO"
-            .Cells(8).Value = "Decimal"
-            .Cells(11).Value = "Read"
-            .Cells(13).Value = NO_DATA_STRING
+            .Cells(ColEnable).Value = True
+            .Cells(ColNode).Value = 3
+            .Cells(ColDescription).Value = "Module Name"
+            .Cells(ColIndex).Value = "0x1008"
+            .Cells(ColSubindex).Value = "0x0"
+            .Cells(ColType).Value = CanTypeToDisplayString(TCanType.STR)
+            .Cells(ColByteOffset).Value = 0
+            .Cells(ColAccess).Value = "RO"
+            .Cells(ColFormat).Value = "Decimal"
+            .Cells(ColReadSubmit).Value = "Read"
+            .Cells(ColWriteSubmit).Value = NO_DATA_STRING
             ' Stored as a string to match the "True" comparison in ReadRow.
-            .Cells(15).Value = "True"
-            .Cells(12).Value = ""
-            .Cells(16).Value = 0
-            .Cells(17).Value = 0
-            .Cells(18).Value = False
-            .Cells(19).Value = False
+            .Cells(DGVColumns.Valid).Value = "True"
+            .Cells(ColWriteData).Value = ""
+            .Cells(ColReadAge).Value = 0
+            .Cells(ColWriteAge).Value = 0
+            .Cells(ColHeader).Value = False
+            .Cells(ColHighlight).Value = False
 
         End With
 

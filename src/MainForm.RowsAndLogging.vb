@@ -36,7 +36,7 @@ Partial Public Class MainForm
         ' Set cell values
         With mainDGV.Rows(rowIndex)
             .Cells(ColEnable).Value = enabled
-            .Cells(ColEDS).Value = ""
+            .Cells(ColNode).Value = ""
             .Cells(ColDescription).Value = headerText
             .Cells(ColIndex).Value = ""
             .Cells(ColSubindex).Value = ""
@@ -86,7 +86,7 @@ Partial Public Class MainForm
                     Case "RW"
                         readSubmitCell.Value = "Read"
                         writeSubmitCell.Value = "Write"
-                        EnableCell(.Cells(ColEDS), True, True, highlighted)
+                        EnableCell(.Cells(ColNode), True, True, highlighted)
                         EnableCell(.Cells(ColSubindex), True, True, highlighted)
                         EnableCell(.Cells(ColReadData), True, False, highlighted)
                         EnableCell(.Cells(ColReadStatus), True, False, highlighted)
@@ -95,7 +95,7 @@ Partial Public Class MainForm
                     Case "RO"
                         readSubmitCell.Value = "Read"
                         writeSubmitCell.Value = NO_DATA_STRING
-                        EnableCell(.Cells(ColEDS), True, True, highlighted)
+                        EnableCell(.Cells(ColNode), True, True, highlighted)
                         EnableCell(.Cells(ColSubindex), True, True, highlighted)
                         EnableCell(.Cells(ColReadData), True, False, highlighted)
                         EnableCell(.Cells(ColReadStatus), True, False, highlighted)
@@ -107,7 +107,7 @@ Partial Public Class MainForm
                     Case "WO"
                         readSubmitCell.Value = NO_DATA_STRING
                         writeSubmitCell.Value = "Write"
-                        EnableCell(.Cells(ColEDS), True, True, highlighted)
+                        EnableCell(.Cells(ColNode), True, True, highlighted)
                         EnableCell(.Cells(ColSubindex), True, True, highlighted)
                         EnableCell(.Cells(ColReadData), False, False, highlighted)
                         EnableCell(.Cells(ColReadStatus), False, False, highlighted)
@@ -118,7 +118,7 @@ Partial Public Class MainForm
                     Case "PDO"
                         readSubmitCell.Value = NO_DATA_STRING
                         writeSubmitCell.Value = NO_DATA_STRING
-                        EnableCell(.Cells(ColEDS), True, True, highlighted)
+                        EnableCell(.Cells(ColNode), True, True, highlighted)
                         EnableCell(.Cells(ColSubindex), False, True, highlighted)
                         EnableCell(.Cells(ColReadData), True, False, highlighted)
                         EnableCell(.Cells(ColReadStatus), True, False, highlighted)
@@ -139,7 +139,7 @@ Partial Public Class MainForm
                     Case "PPMS"
                         readSubmitCell.Value = "Read"
                         writeSubmitCell.Value = NO_DATA_STRING
-                        EnableCell(.Cells(ColEDS), False, True, highlighted)
+                        EnableCell(.Cells(ColNode), False, True, highlighted)
                         EnableCell(.Cells(ColSubindex), False, True, highlighted)
                         EnableCell(.Cells(ColReadData), True, False, highlighted)
                         EnableCell(.Cells(ColReadStatus), True, False, highlighted)
@@ -215,7 +215,7 @@ Partial Public Class MainForm
             mainDGV.Item(ColHeader, newRow).Value = False
             ' Set cells to values from file, validating and setting to a default if necessary
             mainDGV.Rows(newRow).Cells(ColEnable).Value = enabledBool
-            mainDGV.Rows(newRow).Cells(ColEDS).Value = node
+            mainDGV.Rows(newRow).Cells(ColNode).Value = node
             mainDGV.Rows(newRow).Cells(ColIndex).Value = index
             mainDGV.Rows(newRow).Cells(ColSubindex).Value = subindex
             mainDGV.Rows(newRow).Cells(ColDescription).Value = description
@@ -237,9 +237,9 @@ Partial Public Class MainForm
             mainDGV.Rows(newRow).Cells(ColAccess).Value = access
             mainDGV.Rows(newRow).Cells(ColReadSubmit).Value = "Read"
             mainDGV.Rows(newRow).Cells(ColWriteSubmit).Value = "Write"
-            ' New rows start with no pending read or write requests.
-            mainDGV.Rows(newRow).Cells(ColReadRequested).Value = 0
-            mainDGV.Rows(newRow).Cells(ColWriteRequested).Value = 0
+            ' New rows start with read and write ages of 0.
+            mainDGV.Rows(newRow).Cells(ColReadAge).Value = 0
+            mainDGV.Rows(newRow).Cells(ColWriteAge).Value = 0
             mainDGV.Rows(newRow).Cells(ColHighlight).Value = isHighlighted
             If isHighlighted Then mainDGV.Rows(newRow).Cells(ColDescription).Style = highlightStyle
         End If
@@ -274,7 +274,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub EnableDataGridViewEditing(ByVal enabled As Boolean)
         ' Set columns to editable or not editable.
-        ' Columns 0, 12, and 13 are always editable.
+        ' The Enabled, write data and Write button columns are always editable.
         For Each dc As DataGridViewColumn In mainDGV.Columns
             dc.ReadOnly = Not enabled
         Next
@@ -603,9 +603,9 @@ Partial Public Class MainForm
         ' the same grid row.
         pdoRows.Clear()
         For Each row As DataGridViewRow In mainDGV.Rows
-            ' A row is listened to only if its access is PDO, it is enabled, and its cell in
-            ' column 15 is True.
-            If row.Cells(ColAccess).Value = "PDO" And RowIsEnabled(row.Index) And row.Cells(15).Value = True Then
+            ' A row is listened to only if its access is PDO, it is enabled, and its Valid
+            ' cell is True.
+            If row.Cells(ColAccess).Value = "PDO" And RowIsEnabled(row.Index) And row.Cells(DGVColumns.Valid).Value = True Then
                 pdoList.Add(New PDOData(NodeFromRow(row.Index), IndexFromRow(row.Index)))
                 pdoRows.Add(row)
             End If

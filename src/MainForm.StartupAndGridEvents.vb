@@ -26,7 +26,7 @@ Partial Public Class MainForm
         alarmFrm.Initialize()
 
         'Build columns in column enum order:
-        For column As DGVColumns = DGVColumns.Enabled To 19
+        For column As DGVColumns = DGVColumns.Enabled To DGVColumns.isHighlighted
             Select Case column
                 Case DGVColumns.Enabled
                     Dim ED As New DataGridViewCheckBoxColumn
@@ -52,9 +52,9 @@ Partial Public Class MainForm
                     TY.SortMode = DataGridViewColumnSortMode.Programmatic
                     TY.Name = ColumnString(column)
                     TY.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
-                    ' Type items are added in TCanType order from unknown to 12, so an item's
+                    ' Type items are added in TCanType order from unknown to Bin, so an item's
                     ' position matches its TCanType value.
-                    For i As TCanType = TCanType.unknown To 12
+                    For i As TCanType = TCanType.unknown To TCanType.Bin
                         TY.Items.Add(CanTypeToDisplayString(i))
                     Next
                 Case DGVColumns.ReadFormat
@@ -88,99 +88,99 @@ Partial Public Class MainForm
                     mainDGV.Columns.Add(TC)
             End Select
         Next
-        mainDGV.Columns(3).HeaderText =
+        mainDGV.Columns(ColIndex).HeaderText =
             "SDO Idx/" & vbNewLine & "PDO Num" & If(ppms.Enabled, "/" & vbNewLine & "M6000 Ch", "")
-        mainDGV.Columns(4).HeaderText = "SDO Subidx"
-        mainDGV.Columns(11).HeaderText = "Read"
-        mainDGV.Columns(13).HeaderText = "Write"
-        mainDGV.Columns(0).HeaderText = ""
-        mainDGV.Columns(7).HeaderText =
+        mainDGV.Columns(ColSubindex).HeaderText = "SDO Subidx"
+        mainDGV.Columns(ColReadSubmit).HeaderText = "Read"
+        mainDGV.Columns(ColWriteSubmit).HeaderText = "Write"
+        mainDGV.Columns(ColEnable).HeaderText = ""
+        mainDGV.Columns(ColAccess).HeaderText =
             "R/W/" & vbNewLine & "PDO" & If(ppms.Enabled, "/" & vbNewLine & "PPMS", "")
-        mainDGV.Columns(6).HeaderText = "Byte" & vbNewLine & "Offset"
-        mainDGV.Columns(2).FillWeight = 200
-        mainDGV.Columns(9).FillWeight = 150
-        mainDGV.Columns(10).FillWeight = 100
-        mainDGV.Columns(12).FillWeight = 150
-        mainDGV.Columns(14).FillWeight = 100
-        mainDGV.Columns(9).ReadOnly = True
-        mainDGV.Columns(10).ReadOnly = True
-        mainDGV.Columns(14).ReadOnly = True
+        mainDGV.Columns(ColByteOffset).HeaderText = "Byte" & vbNewLine & "Offset"
+        mainDGV.Columns(ColDescription).FillWeight = 200
+        mainDGV.Columns(ColReadData).FillWeight = 150
+        mainDGV.Columns(ColReadStatus).FillWeight = 100
+        mainDGV.Columns(ColWriteData).FillWeight = 150
+        mainDGV.Columns(ColWriteStatus).FillWeight = 100
+        mainDGV.Columns(ColReadData).ReadOnly = True
+        mainDGV.Columns(ColReadStatus).ReadOnly = True
+        mainDGV.Columns(ColWriteStatus).ReadOnly = True
 
         'Set column widths:
         'Enabled:
-        mainDGV.Columns(0).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
+        mainDGV.Columns(ColEnable).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColEnable).AutoSizeMode = DataGridViewAutoSizeColumnMode.DisplayedCells
         'ID:
-        mainDGV.Columns(1).Width = 45
-        mainDGV.Columns(1).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColNode).Width = 45
+        mainDGV.Columns(ColNode).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColNode).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'SDO Index:
-        mainDGV.Columns(3).Width = If(ppms.Enabled, 90, 80)
-        mainDGV.Columns(3).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(3).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColIndex).Width = If(ppms.Enabled, 90, 80)
+        mainDGV.Columns(ColIndex).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColIndex).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'SDO subindex:
-        mainDGV.Columns(4).Width = 50
-        mainDGV.Columns(4).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(4).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColSubindex).Width = 50
+        mainDGV.Columns(ColSubindex).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColSubindex).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'Read:
-        mainDGV.Columns(11).Width = 40
-        mainDGV.Columns(11).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(11).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColReadSubmit).Width = 40
+        mainDGV.Columns(ColReadSubmit).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColReadSubmit).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'Write:
-        mainDGV.Columns(13).Width = 40
-        mainDGV.Columns(13).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(13).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColWriteSubmit).Width = 40
+        mainDGV.Columns(ColWriteSubmit).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColWriteSubmit).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'Access:
-        mainDGV.Columns(7).Width = If(ppms.Enabled, 60, 55)
-        mainDGV.Columns(7).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(7).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColAccess).Width = If(ppms.Enabled, 60, 55)
+        mainDGV.Columns(ColAccess).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColAccess).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
 
         'Set remaining column widths:
         'Type:
-        mainDGV.Columns(5).Width = 90
-        mainDGV.Columns(5).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(5).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColType).Width = 90
+        mainDGV.Columns(ColType).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColType).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'Format:
-        mainDGV.Columns(8).Width = 70
-        mainDGV.Columns(8).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(8).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColFormat).Width = 70
+        mainDGV.Columns(ColFormat).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColFormat).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         'Byte Offset:
-        mainDGV.Columns(6).Width = 40
-        mainDGV.Columns(6).Resizable = DataGridViewTriState.False
-        mainDGV.Columns(6).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+        mainDGV.Columns(ColByteOffset).Width = 40
+        mainDGV.Columns(ColByteOffset).Resizable = DataGridViewTriState.False
+        mainDGV.Columns(ColByteOffset).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
 
         'Set Tool Tip text for PDO columns:
-        mainDGV.Columns(0).ToolTipText = "Enable/disable for auto read" & vbCr & "and logging to file."
-        mainDGV.Columns(1).ToolTipText = "1 - 127 (Decimal)"
-        mainDGV.Columns(3).ToolTipText = "SDO: 0x0000 to 0xFFFF (Hex)" & vbCr & "PDO: 0x0 to 0xF (Hex)" & If(ppms.Enabled, vbNewLine & "PPMS: 0 - 255 (Decimal)", "")
-        mainDGV.Columns(4).ToolTipText = "0x00 to 0xFF (Hex)"
-        mainDGV.Columns(6).ToolTipText = "0 - 255 (Decimal)"
+        mainDGV.Columns(ColEnable).ToolTipText = "Enable/disable for auto read" & vbCr & "and logging to file."
+        mainDGV.Columns(ColNode).ToolTipText = "1 - 127 (Decimal)"
+        mainDGV.Columns(ColIndex).ToolTipText = "SDO: 0x0000 to 0xFFFF (Hex)" & vbCr & "PDO: 0x0 to 0xF (Hex)" & If(ppms.Enabled, vbNewLine & "PPMS: 0 - 255 (Decimal)", "")
+        mainDGV.Columns(ColSubindex).ToolTipText = "0x00 to 0xFF (Hex)"
+        mainDGV.Columns(ColByteOffset).ToolTipText = "0 - 255 (Decimal)"
 
         'Hide some columns:
-        mainDGV.Columns(15).Visible = False
-        mainDGV.Columns(8).Visible = False
-        mainDGV.Columns(16).Visible = False
-        mainDGV.Columns(17).Visible = False
-        mainDGV.Columns(6).Visible = False
-        mainDGV.Columns(18).Visible = False
-        mainDGV.Columns(19).Visible = False
+        mainDGV.Columns(DGVColumns.Valid).Visible = False
+        mainDGV.Columns(ColFormat).Visible = False
+        mainDGV.Columns(ColReadAge).Visible = False
+        mainDGV.Columns(ColWriteAge).Visible = False
+        mainDGV.Columns(ColByteOffset).Visible = False
+        mainDGV.Columns(ColHeader).Visible = False
+        mainDGV.Columns(ColHighlight).Visible = False
 
         'Indentify what should be saved on save:
-        saveColumnIndices.Add(0) 'Enable/Disable
-        saveColumnIndices.Add(1) 'Node Id
-        saveColumnIndices.Add(2)
-        saveColumnIndices.Add(3) 'SDO Index
-        saveColumnIndices.Add(4) 'SDO Subindex
-        saveColumnIndices.Add(5) 'Type
-        saveColumnIndices.Add(6) 'Byte offset
-        saveColumnIndices.Add(7) 'Access
-        saveColumnIndices.Add(8) 'Read format
-        saveColumnIndices.Add(9)
-        saveColumnIndices.Add(10)
-        saveColumnIndices.Add(12)
-        saveColumnIndices.Add(14)
-        saveColumnIndices.Add(18)
-        saveColumnIndices.Add(19)
+        saveColumnIndices.Add(ColEnable) 'Enable/Disable
+        saveColumnIndices.Add(ColNode) 'Node Id
+        saveColumnIndices.Add(ColDescription)
+        saveColumnIndices.Add(ColIndex) 'SDO Index
+        saveColumnIndices.Add(ColSubindex) 'SDO Subindex
+        saveColumnIndices.Add(ColType) 'Type
+        saveColumnIndices.Add(ColByteOffset) 'Byte offset
+        saveColumnIndices.Add(ColAccess) 'Access
+        saveColumnIndices.Add(ColFormat) 'Read format
+        saveColumnIndices.Add(ColReadData)
+        saveColumnIndices.Add(ColReadStatus)
+        saveColumnIndices.Add(ColWriteData)
+        saveColumnIndices.Add(ColWriteStatus)
+        saveColumnIndices.Add(ColHeader)
+        saveColumnIndices.Add(ColHighlight)
 
         'Define styles that need to be defined at run time:
         boldStyle = mainDGV.DefaultCellStyle.Clone
@@ -284,9 +284,9 @@ Partial Public Class MainForm
     Private Sub mainDGV_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles mainDGV.CellEndEdit
 
         ValidateRow(e.RowIndex)
-        ' Node ID (1), index/PDO number (3), Access and Enabled are the columns that feed the PDO
+        ' Node ID, index/PDO number, Access and Enabled are the columns that feed the PDO
         ' list, so only edits to them rebuild it.
-        If e.ColumnIndex = DGVColumns.Access Or e.ColumnIndex = 3 Or e.ColumnIndex = 1 Or e.ColumnIndex = DGVColumns.Enabled Then
+        If e.ColumnIndex = DGVColumns.Access Or e.ColumnIndex = ColIndex Or e.ColumnIndex = ColNode Or e.ColumnIndex = DGVColumns.Enabled Then
             'Build PDO list on certain columns if edit changed:
             BuildPDOList()
         End If
@@ -304,13 +304,13 @@ Partial Public Class MainForm
         If e.Row.Index = 0 Then
             'Use blank template for first row:
             SetDefaultCellValues(e.Row)
-        ElseIf mainDGV.Item(18, e.Row.Index - 1).Value Then
-            ' When the row above is a header (column 18 true), the new row is also made a header
-            ' and takes its column 2 text.
-            SetRowAsHeader(e.Row.Index, True, mainDGV.Item(2, e.Row.Index - 1).Value)
+        ElseIf mainDGV.Item(ColHeader, e.Row.Index - 1).Value Then
+            ' When the row above is a header (heading flag set), the new row is also made a header
+            ' and takes its description.
+            SetRowAsHeader(e.Row.Index, True, mainDGV.Item(ColDescription, e.Row.Index - 1).Value)
         Else
             'Else new row should come with default values of previous row if not first row:
-            For column As DGVColumns = DGVColumns.Enabled To 14
+            For column As DGVColumns = DGVColumns.Enabled To DGVColumns.WriteStatus
                 If column = DGVColumns.SubIndex Then
                     'SDO subindex should auto increment on add row:
                     Dim subIX As Short
@@ -318,11 +318,11 @@ Partial Public Class MainForm
                     ' the next value. For example, "0x0A" gives 10, and the new row gets "0x" &
                     ' Hex(11) = "0xB". Hex does not pad, so leading zeros are lost. If the parse
                     ' fails, the previous row's text is copied unchanged.
-                    If Short.TryParse(Replace(CStr(mainDGV.Item(4, e.Row.Index - 1).Value), "0x", ""), NumberStyles.HexNumber, CultureInfo.InvariantCulture, subIX) Then
-                        newRow.Cells(4).Value = "0x" & Hex(subIX + 1)
+                    If Short.TryParse(Replace(CStr(mainDGV.Item(ColSubindex, e.Row.Index - 1).Value), "0x", ""), NumberStyles.HexNumber, CultureInfo.InvariantCulture, subIX) Then
+                        newRow.Cells(ColSubindex).Value = "0x" & Hex(subIX + 1)
                     Else
-                        newRow.Cells(4).Value =
-                            mainDGV.Item(4, e.Row.Index - 1).Value
+                        newRow.Cells(ColSubindex).Value =
+                            mainDGV.Item(ColSubindex, e.Row.Index - 1).Value
                     End If
                 Else
                     newRow.Cells(column).Value =
@@ -354,11 +354,11 @@ Partial Public Class MainForm
     Private Sub mainDGV_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles mainDGV.CellValueChanged
 
         'Propigate header states on Enabled column edit:
-        If e.RowIndex >= 0 AndAlso e.ColumnIndex = DGVColumns.Enabled AndAlso mainDGV.Item(18, e.RowIndex).Value Then
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex = DGVColumns.Enabled AndAlso mainDGV.Item(ColHeader, e.RowIndex).Value Then
             Dim RowIX As Integer = e.RowIndex + 1
             Dim EnabledVal As Boolean = mainDGV.Item(DGVColumns.Enabled, e.RowIndex).Value
             While RowIX < mainDGV.Rows.Count
-                If mainDGV.Item(18, RowIX).Value Then Exit While
+                If mainDGV.Item(ColHeader, RowIX).Value Then Exit While
                 mainDGV.Item(DGVColumns.Enabled, RowIX).Value = EnabledVal
                 RowIX += 1
             End While
@@ -367,8 +367,8 @@ Partial Public Class MainForm
         'Set window header indicating changes available after edit, except for
         'certain columns that don't represent a change to what needs saving:
         If saveColumnIndices.Contains(e.ColumnIndex) And
-                e.ColumnIndex <> 9 And
-                e.ColumnIndex <> 10 Then
+                e.ColumnIndex <> ColReadData And
+                e.ColumnIndex <> ColReadStatus Then
             SetWindowHeader(True)
         End If
 
@@ -514,10 +514,10 @@ Partial Public Class MainForm
 
     Private Sub EnableSelectedRowsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnableSelectedRowsToolStripMenuItem.Click
 
-        'Enable the check box column "0":
+        'Enable the check box column:
         If TestGridEditingAllowedAndShowMessage() Then
             For Each selectedRow As DataGridViewRow In mainDGV.SelectedRows
-                selectedRow.Cells(0).Value = True
+                selectedRow.Cells(ColEnable).Value = True
             Next
             ' RefreshEdit makes a cell that is being edited show the value set in code.
             mainDGV.RefreshEdit()
@@ -527,10 +527,10 @@ Partial Public Class MainForm
 
     Private Sub DisableSelectedRowsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DisableSelectedRowsToolStripMenuItem.Click
 
-        'Disable the check box column "0":
+        'Disable the check box column:
         If TestGridEditingAllowedAndShowMessage() Then
             For Each selectedRow As DataGridViewRow In mainDGV.SelectedRows
-                selectedRow.Cells(0).Value = False
+                selectedRow.Cells(ColEnable).Value = False
             Next
             mainDGV.RefreshEdit()
         End If
@@ -542,13 +542,13 @@ Partial Public Class MainForm
         'Get input dialog reply:
         If TestGridEditingAllowedAndShowMessage() Then
             Dim newNodeID As String
-            newNodeID = InputBox("Enter Node ID:", "Edit Node ID", mainDGV.CurrentRow.Cells(1).Value)
+            newNodeID = InputBox("Enter Node ID:", "Edit Node ID", mainDGV.CurrentRow.Cells(ColNode).Value)
             'Set Node ID for selected grid rows:
             If newNodeID <> "" Then
                 For Each selectedRow As DataGridViewRow In mainDGV.SelectedRows
                     'Don't change header rows:
-                    If Not selectedRow.Cells(18).Value Then
-                        selectedRow.Cells(1).Value = newNodeID
+                    If Not selectedRow.Cells(ColHeader).Value Then
+                        selectedRow.Cells(ColNode).Value = newNodeID
                         ValidateRow(selectedRow.Index)
                     End If
                 Next
@@ -562,13 +562,13 @@ Partial Public Class MainForm
         'Get input dialog reply:
         If TestGridEditingAllowedAndShowMessage() Then
             Dim newSDOIndex As String
-            newSDOIndex = InputBox("Enter SDO Index:", "Edit SDO Index", mainDGV.CurrentRow.Cells(3).Value)
+            newSDOIndex = InputBox("Enter SDO Index:", "Edit SDO Index", mainDGV.CurrentRow.Cells(ColIndex).Value)
             'Set SDO Index for selected grid rows:
             If newSDOIndex <> "" Then
                 For Each selectedRow As DataGridViewRow In mainDGV.SelectedRows
                     'Don't change header rows:
-                    If Not selectedRow.Cells(18).Value Then
-                        selectedRow.Cells(3).Value = newSDOIndex
+                    If Not selectedRow.Cells(ColHeader).Value Then
+                        selectedRow.Cells(ColIndex).Value = newSDOIndex
                         ValidateRow(selectedRow.Index)
                     End If
                 Next
