@@ -160,7 +160,7 @@ Class MultiVuDataFile : Implements IDisposable
     FS.Seek(0, SeekOrigin.End)
     FS.Write(UTF8Enc.GetBytes(LineS), 0, UTF8Enc.GetByteCount(LineS))
     ' Each line is terminated with CR LF.
-    FS.Write(UTF8Enc.GetBytes(Chr(13) & Chr(10)), 0, UTF8Enc.GetByteCount(Chr(13) & Chr(10)))
+    FS.Write(UTF8Enc.GetBytes(vbCrLf), 0, UTF8Enc.GetByteCount(vbCrLf))
   End Sub
 
   Public Shared Sub OpenAFileInMultiVu(ByVal FileName As String)
@@ -379,7 +379,7 @@ Class MultiVuDataFile : Implements IDisposable
     ' The header labels are quoted and ordered by index, which is the same order WriteData uses
     ' for data fields.
     For Each Header As String In From eachCol As DataColumn In ColumnList Order By eachCol.index Select eachCol.Label
-      Headers.Add(Chr(34) & Header & Chr(34))
+      Headers.Add(ControlChars.Quote & Header & ControlChars.Quote)
     Next
     QuickWrite(String.Join(",", Headers.ToArray()))
 
@@ -608,7 +608,7 @@ Class MultiVuDataFile : Implements IDisposable
     Try
       Return parseString.ReadFields
     Catch ex As FileIO.MalformedLineException
-      Throw New MultiVuFileException("Malformed line in file. Unable to process: " & Chr(13) & Chr(10) & line)
+      Throw New MultiVuFileException("Malformed line in file. Unable to process: " & vbCrLf & line)
     End Try
   End Function
 

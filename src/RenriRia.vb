@@ -182,7 +182,7 @@ Friend Class RenriRia
         If size = 0 Then
             Dim rest(usable - byteOffset - 1) As Byte
             Array.Copy(data, byteOffset, rest, 0, rest.Length)
-            If type = TCanType.STR Then Return Encoding.UTF8.GetString(rest).TrimEnd(Chr(0))
+            If type = TCanType.STR Then Return Encoding.UTF8.GetString(rest).TrimEnd(ControlChars.NullChar)
             Return rest
         End If
 

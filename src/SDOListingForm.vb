@@ -50,7 +50,7 @@ Public Class SDOListingForm
         ' Keep this loop in list order; the combo box index and the list index must stay aligned.
         For Each mod1 In modules
             'Model 6000 should just show its name. Other modules should include the node
-            If mod1.Node = &HFF Then
+            If mod1.Node = MODEL_6000_NODE Then
                 cbModules.Items.Add(mod1.Name)
             Else
                 cbModules.Items.Add("Node " & mod1.Node & ":  " & mod1.Name)
@@ -525,8 +525,8 @@ Public Class SDOListingForm
             End If
 
             'at this point we have the first four values. Let's go ahead and add it
-            'replacing 255 with blank string
-            owningForm.AddRowWithValues(True, If(parseNode = 255, "", parseNode), parseIndex, parseSubIndex, parseDesc, parseType, 0, "Decimal", "", "", "", "", parseAccess, False, False, -1)
+            'replacing the Model 6000 node with blank string
+            owningForm.AddRowWithValues(True, If(parseNode = MODEL_6000_NODE, "", parseNode), parseIndex, parseSubIndex, parseDesc, parseType, 0, "Decimal", "", "", "", "", parseAccess, False, False, -1)
             Return True
 
         Catch e As Exception
@@ -790,15 +790,15 @@ Public Class SDOListingForm
             "",
             "",
             63))
-        ' Added last and only when enabled. Node &HFF makes the combo show the name alone and
-        ' leaves the grid's node cell blank.
+        ' Added last and only when enabled. MODEL_6000_NODE makes the combo show the name alone
+        ' and leaves the grid's node cell blank.
         If Model6000.Instance.Enabled Then
             modules.Add(
             New RENRIRIAModule(
             "Model 6000",
             "Model6000_Dictionary.html",
             "",
-            &HFF))
+            MODEL_6000_NODE))
         End If
     End Sub
 

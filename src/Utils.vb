@@ -32,7 +32,7 @@ Friend Class Utils
             ' searched as a fallback.
             Dim openBaseKeyMethod As Reflection.MethodInfo = registryType.GetMethod("OpenBaseKey")
             If Not IsNothing(openBaseKeyMethod) Then
-                key = openBaseKeyMethod.Invoke(registryType, New Object() {Microsoft.Win32.RegistryHive.ClassesRoot, 512}).OpenSubKey(String.Format("CLSID\{{{0}}}\LocalServer32\", System.Type.GetTypeFromProgID(multiVuApp).GUID))
+                key = openBaseKeyMethod.Invoke(registryType, New Object() {Microsoft.Win32.RegistryHive.ClassesRoot, Microsoft.Win32.RegistryView.Registry64}).OpenSubKey(String.Format("CLSID\{{{0}}}\LocalServer32\", System.Type.GetTypeFromProgID(multiVuApp).GUID))
             Else
                 key = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(String.Format("CLSID\{{{0}}}\LocalServer32\", System.Type.GetTypeFromProgID(multiVuApp).GUID))
                 If IsNothing(key) Then key = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(String.Format("Wow6432Node\CLSID\{{{0}}}\LocalServer32\", System.Type.GetTypeFromProgID(multiVuApp).GUID))
