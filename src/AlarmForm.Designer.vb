@@ -24,7 +24,7 @@ Partial Class AlarmForm
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AlarmForm))
         Me.dgvEmcy = New System.Windows.Forms.DataGridView
-        Me.btnReadAlarmsFromFIFO = New System.Windows.Forms.Label
+        Me.lblFIFONode = New System.Windows.Forms.Label
         Me.btnGetAlarmsFromFIFO = New System.Windows.Forms.Button
         Me.tbNode = New System.Windows.Forms.TextBox
         Me.btnClear = New System.Windows.Forms.Button
@@ -63,15 +63,15 @@ Partial Class AlarmForm
         Me.dgvEmcy.Size = New System.Drawing.Size(639, 278)
         Me.dgvEmcy.TabIndex = 1
         '
-        'btnReadAlarmsFromFIFO
+        'lblFIFONode
         '
-        Me.btnReadAlarmsFromFIFO.AutoSize = True
-        Me.btnReadAlarmsFromFIFO.Location = New System.Drawing.Point(12, 75)
-        Me.btnReadAlarmsFromFIFO.Name = "btnReadAlarmsFromFIFO"
-        Me.btnReadAlarmsFromFIFO.Size = New System.Drawing.Size(36, 13)
-        Me.btnReadAlarmsFromFIFO.TabIndex = 7
-        Me.btnReadAlarmsFromFIFO.Text = "Node:"
-        Me.btnReadAlarmsFromFIFO.TextAlign = System.Drawing.ContentAlignment.TopRight
+        Me.lblFIFONode.AutoSize = True
+        Me.lblFIFONode.Location = New System.Drawing.Point(12, 75)
+        Me.lblFIFONode.Name = "lblFIFONode"
+        Me.lblFIFONode.Size = New System.Drawing.Size(36, 13)
+        Me.lblFIFONode.TabIndex = 7
+        Me.lblFIFONode.Text = "Node:"
+        Me.lblFIFONode.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'btnGetAlarmsFromFIFO
         '
@@ -245,7 +245,7 @@ Partial Class AlarmForm
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.btnClear)
-        Me.Controls.Add(Me.btnReadAlarmsFromFIFO)
+        Me.Controls.Add(Me.lblFIFONode)
         Me.Controls.Add(Me.btnGetAlarmsFromFIFO)
         Me.Controls.Add(Me.tbNode)
         Me.Controls.Add(Me.dgvEmcy)
@@ -266,7 +266,7 @@ Partial Class AlarmForm
 
     End Sub
     Friend WithEvents dgvEmcy As System.Windows.Forms.DataGridView
-    Friend WithEvents btnReadAlarmsFromFIFO As System.Windows.Forms.Label
+    Friend WithEvents lblFIFONode As System.Windows.Forms.Label
     Friend WithEvents btnGetAlarmsFromFIFO As System.Windows.Forms.Button
     Friend WithEvents tbNode As System.Windows.Forms.TextBox
     Friend WithEvents btnClear As System.Windows.Forms.Button

@@ -1,7 +1,7 @@
 Public Class FindStringForm
     Private columnsToSearch As New List(Of MainForm.DGVColumns)
 
-    Private Sub frmFind_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FindStringForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         CenterToParent()
         lblStatus.Text = ""
         cbDescription.Tag = MainForm.DGVColumns.Description

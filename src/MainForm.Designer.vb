@@ -14,7 +14,7 @@ Partial Class MainForm
         Me.AddRowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopySelectedToEndToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopySelectedBelowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.InsertSeparatorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.InsertHeadingToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
         Me.DeleteSelectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
@@ -92,7 +92,7 @@ Partial Class MainForm
         '
         'contextMenuForDGV
         '
-        Me.contextMenuForDGV.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddRowToolStripMenuItem, Me.CopySelectedToEndToolStripMenuItem, Me.CopySelectedBelowToolStripMenuItem, Me.InsertSeparatorToolStripMenuItem, Me.ToolStripSeparator3, Me.DeleteSelectionToolStripMenuItem, Me.ToolStripSeparator2, Me.EnableSelectedRowsToolStripMenuItem, Me.DisableSelectedRowsToolStripMenuItem, Me.ToolStripSeparator1, Me.HighlightSelectedRowsToolStripMenuItem, Me.UnhighlightSelectedRowsToolStripMenuItem, Me.ToolStripSeparator7, Me.SetNodeForSelectedRowsToolStripMenuItem, Me.SetIndexForSelectedRowsToolStripMenuItem, Me.ToolStripSeparator4, Me.ReadSelectedSDOsToolStripMenuItem, Me.WriteSelectedSDOsToolStripMenuItem, Me.ToolStripSeparator8, Me.LargeDisplayToolStripMenuItem})
+        Me.contextMenuForDGV.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddRowToolStripMenuItem, Me.CopySelectedToEndToolStripMenuItem, Me.CopySelectedBelowToolStripMenuItem, Me.InsertHeadingToolStripMenuItem, Me.ToolStripSeparator3, Me.DeleteSelectionToolStripMenuItem, Me.ToolStripSeparator2, Me.EnableSelectedRowsToolStripMenuItem, Me.DisableSelectedRowsToolStripMenuItem, Me.ToolStripSeparator1, Me.HighlightSelectedRowsToolStripMenuItem, Me.UnhighlightSelectedRowsToolStripMenuItem, Me.ToolStripSeparator7, Me.SetNodeForSelectedRowsToolStripMenuItem, Me.SetIndexForSelectedRowsToolStripMenuItem, Me.ToolStripSeparator4, Me.ReadSelectedSDOsToolStripMenuItem, Me.WriteSelectedSDOsToolStripMenuItem, Me.ToolStripSeparator8, Me.LargeDisplayToolStripMenuItem})
         Me.contextMenuForDGV.Name = "cmSDO"
         Me.contextMenuForDGV.Size = New System.Drawing.Size(322, 376)
         '
@@ -117,11 +117,11 @@ Partial Class MainForm
         Me.CopySelectedBelowToolStripMenuItem.Size = New System.Drawing.Size(321, 24)
         Me.CopySelectedBelowToolStripMenuItem.Text = "Insert Copy Below Selection"
         '
-        'InsertSeparatorToolStripMenuItem
+        'InsertHeadingToolStripMenuItem
         '
-        Me.InsertSeparatorToolStripMenuItem.Name = "InsertSeparatorToolStripMenuItem"
-        Me.InsertSeparatorToolStripMenuItem.Size = New System.Drawing.Size(321, 24)
-        Me.InsertSeparatorToolStripMenuItem.Text = "Insert Heading"
+        Me.InsertHeadingToolStripMenuItem.Name = "InsertHeadingToolStripMenuItem"
+        Me.InsertHeadingToolStripMenuItem.Size = New System.Drawing.Size(321, 24)
+        Me.InsertHeadingToolStripMenuItem.Text = "Insert Heading"
         '
         'ToolStripSeparator3
         '

@@ -39,7 +39,7 @@ Partial Public Class MainForm
     Private Sub OpenCDLFile(ByVal fileAndPath As String)
         Dim inFile As StreamReader = Nothing
         Dim i As Integer
-        Dim sBytes As String = ""
+        Dim sLine As String = ""
         Dim sIndex As String = ""
         Dim sDesc As String = ""
         Dim sSubIndex As String = ""
@@ -50,7 +50,7 @@ Partial Public Class MainForm
         Dim ByteWriteString As String = ""
         Dim writeIndexString As String = ""
         Dim isReadSDO As Boolean = True
-        Dim accessSpecifier As String = ""
+        Dim formatSpecifier As String = ""
         Try
             inFile = System.IO.File.OpenText(fileAndPath)
 
@@ -58,11 +58,11 @@ Partial Public Class MainForm
             For i = 1 To 4
                 ' Only the fourth header line is kept. It is parsed below as the number of read
                 ' records.
-                sBytes = inFile.ReadLine
+                sLine = inFile.ReadLine
             Next
 
             'Get the number of lines for read SDOs
-            Dim numberReadLines As Short = CShort(sBytes)
+            Dim numberReadLines As Short = CShort(sLine)
             For i = 1 To numberReadLines
                 sIndex = TryConvertIntegerString_HandlesHexAndDecimal(inFile.ReadLine, False) 'Read index in hex format
                 sDesc = inFile.ReadLine 'Read description
@@ -71,26 +71,26 @@ Partial Public Class MainForm
                 sDataType = CANDataLoggerAndCOPBrowserTypeToDisplayString(inFile.ReadLine) 'Read datatype string and convert it
                 FlagSpecifiedString = inFile.ReadLine 'Read the flag-specified string
                 indexString = inFile.ReadLine 'Read the index string
-                sBytes = inFile.ReadLine 'Read the flag-supported value
+                sLine = inFile.ReadLine 'Read the flag-supported value
                 ' A flag-supported value of "1" marks a read SDO. Any other value, including a
                 ' missing line, does not.
-                If sBytes = "1" Then
+                If sLine = "1" Then
                     isReadSDO = True
                 Else
                     isReadSDO = False
                 End If
-                sBytes = inFile.ReadLine 'Read the hex/decimal string
-                If sBytes = "Hex" Then
-                    accessSpecifier = "Hex"
+                sLine = inFile.ReadLine 'Read the hex/decimal string
+                If sLine = "Hex" Then
+                    formatSpecifier = "Hex"
                 Else
-                    accessSpecifier = "Decimal"
+                    formatSpecifier = "Decimal"
                 End If
-                AddRowWithValues(isReadSDO, sIndex, sSubIndex, sBitNumber, sDesc, sDataType, 0, accessSpecifier, FlagSpecifiedString, indexString, "", "", "RO", False, False, -1)
+                AddRowWithValues(isReadSDO, sIndex, sSubIndex, sBitNumber, sDesc, sDataType, 0, formatSpecifier, FlagSpecifiedString, indexString, "", "", "RO", False, False, -1)
             Next
 
             'Get the number of lines for write SDOs
-            sBytes = inFile.ReadLine
-            Dim numberWriteLines As Short = CShort(sBytes)
+            sLine = inFile.ReadLine
+            Dim numberWriteLines As Short = CShort(sLine)
             For i = 1 To numberWriteLines
                 sIndex = TryConvertIntegerString_HandlesHexAndDecimal(inFile.ReadLine, False) 'Read index in hex format
                 sDesc = inFile.ReadLine 'Read description
@@ -110,8 +110,8 @@ Partial Public Class MainForm
                 Dim foundPPMS As Boolean = False
                 ' Peek > 0 stops at end of file and also at a character with code 0.
                 While inFile.Peek > 0
-                    sBytes = inFile.ReadLine
-                    If sBytes = "PPMS" Then
+                    sLine = inFile.ReadLine
+                    If sLine = "PPMS" Then
                         foundPPMS = True
                         Exit While
                     End If
@@ -121,21 +121,21 @@ Partial Public Class MainForm
                 If foundPPMS Then
                     inFile.ReadLine() 'Read out the first PPMS line (PPMS title) - this line cannot be used
                     While inFile.Peek > 0
-                        sBytes = inFile.ReadLine()
+                        sLine = inFile.ReadLine()
                         ' A line shorter than 4 characters ends the PPMS section.
-                        If sBytes.Length < 4 Then 'If the length of the line is not more than 4 then the line cannot contain PPMS commands
+                        If sLine.Length < 4 Then 'If the length of the line is not more than 4 then the line cannot contain PPMS commands
                             Exit While
                         End If
                         ' A command line has "x" as its fourth character. The first character is
                         ' the channel digit, the next two are the number, and the description
                         ' starts at the fifth character.
-                        If sBytes.Substring(3, 1) = "x" Then
+                        If sLine.Substring(3, 1) = "x" Then
                             'Get the PPMS index and convert it, then get the PPMS description, and then add the PPMS command to the datagrid
-                            Dim PPMSChannel As Byte = CByte(sBytes.Substring(0, 1))
+                            Dim PPMSChannel As Byte = CByte(sLine.Substring(0, 1))
                             ' Each channel spans 32 sub-indices: line "207x..." gives channel 2,
                             ' number 07, so 7 + 32 * (2 - 1) = 39.
-                            sSubIndex = CStr(CInt(sBytes.Substring(1, 2)) + 32 * (PPMSChannel - 1))
-                            sDesc = sBytes.Substring(4)
+                            sSubIndex = CStr(CInt(sLine.Substring(1, 2)) + 32 * (PPMSChannel - 1))
+                            sDesc = sLine.Substring(4)
                             AddRowWithValues(True, "", sSubIndex, "", sDesc, "String", 0, "Decimal", "", "", "", "", "PPMS", False, False, -1)
                         End If
                     End While
@@ -155,7 +155,7 @@ Partial Public Class MainForm
     Private Sub OpenBROFile(ByVal fileAndPath As String)
         Dim inFile As StreamReader = Nothing
         Dim i As Integer
-        Dim sBytes As String = ""
+        Dim sLine As String = ""
         Dim sIndex As String = ""
         Dim sDesc As String = ""
         Dim sSubIndex As String = ""
@@ -184,8 +184,8 @@ Partial Public Class MainForm
                 Dim valueList As New List(Of String)({"Signed-8", "Signed-16", "Signed-32", "Signed-64", "Unsigned-8", "Unsigned-16", "Unsigned-32", "Unsigned-64", _
                                                       "Float-32", "Double", "Byte Array"})
                 Do
-                    sBytes = inFile.ReadLine
-                Loop Until sBytes Is Nothing OrElse valueList.Contains(sBytes)
+                    sLine = inFile.ReadLine
+                Loop Until sLine Is Nothing OrElse valueList.Contains(sLine)
 
                 'Count the number of lines from this datatype line until the next datatype line is found, this is the number of lines for
                 'read SDOs followed by the write SDOs and then the extra lines
@@ -193,9 +193,9 @@ Partial Public Class MainForm
                     ' The count ends on the next datatype line, so nExtraLinesForReadLines is the
                     ' record length in lines, measured from one type line to the next (or to the end
                     ' of the file).
-                    sBytes = inFile.ReadLine
+                    sLine = inFile.ReadLine
                     nExtraLinesForReadLines += 1
-                Loop Until sBytes Is Nothing OrElse valueList.Contains(sBytes)
+                Loop Until sLine Is Nothing OrElse valueList.Contains(sLine)
             End If
 
             'Close the file and reopen it to start from the beginning
@@ -211,16 +211,16 @@ Partial Public Class MainForm
                 sIndex = TryConvertIntegerString_HandlesHexAndDecimal(inFile.ReadLine, False) 'Read index in hex format
                 sSubIndex = TryConvertIntegerString_HandlesHexAndDecimal(inFile.ReadLine, True) 'Read sub-index
                 sBitNumber = TryConvertIntegerString_HandlesHexAndDecimal(inFile.ReadLine, True) 'Read bit-number - not used in CANOpener files
-                sBytes = inFile.ReadLine 'Read the read/write specifier
+                sLine = inFile.ReadLine 'Read the read/write specifier
                 ' isReadSDO is False only when the file has ended at this line.
-                If sBytes Is Nothing Then
+                If sLine Is Nothing Then
                     isReadSDO = False
                 Else
                     isReadSDO = True
                 End If
                 ' Only "WR" makes a write-only row. Any other value is read-only, and this choice
                 ' decides which pair of lines is read after the type.
-                If sBytes = "WR" Then
+                If sLine = "WR" Then
                     accessSpecifier = "WO"
                 Else
                     accessSpecifier = "RO"
@@ -557,9 +557,9 @@ Partial Public Class MainForm
                 End If
                 sValue = .Cells(ColByteOffset).Value
                 IsValidFormat = False
-                Static datasize As Byte
+                Static byteOffset As Byte
                 ' The byte offset accepts any decimal value from 0 to 255.
-                If sValue IsNot Nothing AndAlso Byte.TryParse(sValue, datasize) Then 'Just check to make formatting, not validation, is okay. 
+                If sValue IsNot Nothing AndAlso Byte.TryParse(sValue, byteOffset) Then 'Just check to make formatting, not validation, is okay. 
                     .Cells(ColByteOffset).Style = cellStyle
                     IsValidFormat = True
                 End If
@@ -572,16 +572,16 @@ Partial Public Class MainForm
                 IsValidFormat = False
                 If sValue IsNot Nothing Then
                     If .Cells(ColAccess).Value = "PDO" Then
-                        Static bitNumber As Byte
-                        ' For a PDO, column 3 is a hex bit number from 0 to F, rewritten as "0x"
+                        Static pdoNumber As Byte
+                        ' For a PDO, the index column is a hex PDO number from 0 to F, rewritten as "0x"
                         ' plus one digit. For example, "0xa" becomes "0xA". All "0x" prefixes are
                         ' removed in any case before parsing.
                         If Byte.TryParse(Replace(sValue.ToLower, "0x", ""),
                                          System.Globalization.NumberStyles.HexNumber,
                                          New System.Globalization.CultureInfo("en-US"),
-                                         bitNumber) AndAlso
-                                         (bitNumber >= 0) And (bitNumber <= 15) Then
-                            .Cells(ColIndex).Value = "0x" & bitNumber.ToString("X1")
+                                         pdoNumber) AndAlso
+                                         (pdoNumber >= 0) And (pdoNumber <= 15) Then
+                            .Cells(ColIndex).Value = "0x" & pdoNumber.ToString("X1")
                             .Cells(ColIndex).Style = cellStyle
                             IsValidFormat = True
                         End If
@@ -636,14 +636,14 @@ Partial Public Class MainForm
             End With
             .Cells(DGVColumns.Valid).Value = True
             If Not CBool(.Cells(ColHeader).Value) Then
-                Static extent As Byte
+                Static ppmsItem As Byte
                 Static sValue As String
                 sValue = .Cells(ColIndex).Value
                 Static IsValidFormat As Boolean
                 IsValidFormat = False
                 If sValue IsNot Nothing Then
                     ' The index column must be a decimal value from 0 to 255.
-                    If Byte.TryParse(sValue, extent) Then
+                    If Byte.TryParse(sValue, ppmsItem) Then
                         .Cells(ColIndex).Style = If(mainDGV.Item(ColHighlight, rowIndex).Value, highlightStyle, normalStyle)
                         IsValidFormat = True
                     End If

@@ -41,7 +41,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub InsertHeadingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InsertSeparatorToolStripMenuItem.Click
+    Private Sub InsertHeadingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InsertHeadingToolStripMenuItem.Click
         If TestGridEditingAllowedAndShowMessage() = False Then Exit Sub
         Dim r As Integer = 0
 

@@ -420,26 +420,26 @@ Partial Public Class MainForm
 
                 If .ShowDialog = DialogResult.OK Then
 
-                    Dim op As String = .FileName
+                    Dim fileAndPath As String = .FileName
 
                     ' The folder of the chosen file is remembered and saved in settings for the
                     ' next dialog.
-                    SetLastCOPPath(Path.GetDirectoryName(op))
+                    SetLastCOPPath(Path.GetDirectoryName(fileAndPath))
 
                     ' The text after the last dot, upper-cased, picks the reader. Unlisted
                     ' extensions are ignored.
-                    Select Case op.Split("."c).Last.ToUpper
+                    Select Case fileAndPath.Split("."c).Last.ToUpper
                         Case "COP"
-                            OpenCANOpenerFile(op)
+                            OpenCANOpenerFile(fileAndPath)
                             ' Only a .cop file opened without appending becomes the file that
                             ' later saves write to.
-                            If Not append Then SetSaveFile(op)
+                            If Not append Then SetSaveFile(fileAndPath)
                         Case "CDL"
-                            OpenCDLFile(op)
+                            OpenCDLFile(fileAndPath)
                         Case "BRO"
-                            OpenBROFile(op)
+                            OpenBROFile(fileAndPath)
                         Case "QMAP"
-                            OpenQMAPFile(op)
+                            OpenQMAPFile(fileAndPath)
                     End Select
                 End If
             End With
@@ -469,11 +469,11 @@ Partial Public Class MainForm
         loggingFrm.tbLogReadIntervalSec.Text = theCOPFile.LogRead_Interval_sec
 
         Dim skippedRows As Integer = 0
-        For Each col As Microsoft.VisualBasic.Collection In theCOPFile.DataRows
+        For Each rowValues As Microsoft.VisualBasic.Collection In theCOPFile.DataRows
             ' A row that throws while being added is skipped, the remaining rows still load, and
             ' the user is told how many were skipped.
             Try
-                AddRowWithValues(col.Item(ColumnString(DGVColumns.Enabled)), col.Item(ColumnString(DGVColumns.Node)), col.Item(ColumnString(DGVColumns.Index)), col.Item(ColumnString(DGVColumns.SubIndex)), col.Item(ColumnString(DGVColumns.Description)), col.Item(ColumnString(DGVColumns.Type)), col.Item(ColumnString(DGVColumns.ByteOffset)), col.Item(ColumnString(DGVColumns.ReadFormat)), col.Item(ColumnString(DGVColumns.ReadData)), col.Item(ColumnString(DGVColumns.ReadStatus)), col.Item(ColumnString(DGVColumns.WriteData)), col.Item(ColumnString(DGVColumns.WriteStatus)), col.Item(ColumnString(DGVColumns.Access)), col.Item(ColumnString(DGVColumns.isHeading)), col.Item(ColumnString(DGVColumns.isHighlighted)), -1)
+                AddRowWithValues(rowValues.Item(ColumnString(DGVColumns.Enabled)), rowValues.Item(ColumnString(DGVColumns.Node)), rowValues.Item(ColumnString(DGVColumns.Index)), rowValues.Item(ColumnString(DGVColumns.SubIndex)), rowValues.Item(ColumnString(DGVColumns.Description)), rowValues.Item(ColumnString(DGVColumns.Type)), rowValues.Item(ColumnString(DGVColumns.ByteOffset)), rowValues.Item(ColumnString(DGVColumns.ReadFormat)), rowValues.Item(ColumnString(DGVColumns.ReadData)), rowValues.Item(ColumnString(DGVColumns.ReadStatus)), rowValues.Item(ColumnString(DGVColumns.WriteData)), rowValues.Item(ColumnString(DGVColumns.WriteStatus)), rowValues.Item(ColumnString(DGVColumns.Access)), rowValues.Item(ColumnString(DGVColumns.isHeading)), rowValues.Item(ColumnString(DGVColumns.isHighlighted)), -1)
             Catch ex As Exception
                 skippedRows += 1
             End Try

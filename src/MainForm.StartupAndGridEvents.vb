@@ -29,63 +29,63 @@ Partial Public Class MainForm
         For column As DGVColumns = DGVColumns.Enabled To DGVColumns.isHighlighted
             Select Case column
                 Case DGVColumns.Enabled
-                    Dim ED As New DataGridViewCheckBoxColumn
-                    ED.Name = ColumnString(column)
-                    ED.SortMode = DataGridViewColumnSortMode.Programmatic
-                    mainDGV.Columns.Add(ED)
+                    Dim enabledColumn As New DataGridViewCheckBoxColumn
+                    enabledColumn.Name = ColumnString(column)
+                    enabledColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    mainDGV.Columns.Add(enabledColumn)
                 Case DGVColumns.Access
-                    Dim AL As New DataGridViewComboBoxColumn()
-                    mainDGV.Columns.Add(AL)
-                    AL.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
-                    AL.Name = ColumnString(column)
-                    AL.SortMode = DataGridViewColumnSortMode.Programmatic
-                    AL.Items.Add("RW")
-                    AL.Items.Add("RO")
-                    AL.Items.Add("WO")
-                    AL.Items.Add("PDO")
+                    Dim accessColumn As New DataGridViewComboBoxColumn()
+                    mainDGV.Columns.Add(accessColumn)
+                    accessColumn.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
+                    accessColumn.Name = ColumnString(column)
+                    accessColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    accessColumn.Items.Add("RW")
+                    accessColumn.Items.Add("RO")
+                    accessColumn.Items.Add("WO")
+                    accessColumn.Items.Add("PDO")
                     If ppms.Enabled Then
-                        AL.Items.Add("PPMS")
+                        accessColumn.Items.Add("PPMS")
                     End If
                 Case DGVColumns.Type
-                    Dim TY As New DataGridViewComboBoxColumn()
-                    mainDGV.Columns.Add(TY)
-                    TY.SortMode = DataGridViewColumnSortMode.Programmatic
-                    TY.Name = ColumnString(column)
-                    TY.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
+                    Dim typeColumn As New DataGridViewComboBoxColumn()
+                    mainDGV.Columns.Add(typeColumn)
+                    typeColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    typeColumn.Name = ColumnString(column)
+                    typeColumn.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
                     ' Type items are added in TCanType order from unknown to Bin, so an item's
                     ' position matches its TCanType value.
                     For i As TCanType = TCanType.unknown To TCanType.Bin
-                        TY.Items.Add(CanTypeToDisplayString(i))
+                        typeColumn.Items.Add(CanTypeToDisplayString(i))
                     Next
                 Case DGVColumns.ReadFormat
-                    Dim TM As New DataGridViewComboBoxColumn()
-                    TM.SortMode = DataGridViewColumnSortMode.Programmatic
-                    mainDGV.Columns.Add(TM)
-                    TM.Name = ColumnString(column)
-                    TM.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
-                    TM.Items.Add("Decimal")
-                    TM.Items.Add("Hex")
+                    Dim formatColumn As New DataGridViewComboBoxColumn()
+                    formatColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    mainDGV.Columns.Add(formatColumn)
+                    formatColumn.Name = ColumnString(column)
+                    formatColumn.DisplayStyle = DataGridViewComboBoxDisplayStyle.ComboBox
+                    formatColumn.Items.Add("Decimal")
+                    formatColumn.Items.Add("Hex")
                 Case DGVColumns.ReadButton
-                    Dim RD As New DataGridViewButtonColumn()
-                    RD.SortMode = DataGridViewColumnSortMode.Programmatic
-                    mainDGV.Columns.Add(RD)
-                    RD.Text = "Read"
-                    RD.Name = ColumnString(column)
+                    Dim readButtonColumn As New DataGridViewButtonColumn()
+                    readButtonColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    mainDGV.Columns.Add(readButtonColumn)
+                    readButtonColumn.Text = "Read"
+                    readButtonColumn.Name = ColumnString(column)
                     ' With this False, the button caption comes from each cell's value, not from
                     ' the column Text.
-                    RD.UseColumnTextForButtonValue = False
+                    readButtonColumn.UseColumnTextForButtonValue = False
                 Case DGVColumns.WriteButton
-                    Dim WR As New DataGridViewButtonColumn()
-                    WR.SortMode = DataGridViewColumnSortMode.Programmatic
-                    mainDGV.Columns.Add(WR)
-                    WR.Text = "Write"
-                    WR.Name = ColumnString(column)
-                    WR.UseColumnTextForButtonValue = False
+                    Dim writeButtonColumn As New DataGridViewButtonColumn()
+                    writeButtonColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    mainDGV.Columns.Add(writeButtonColumn)
+                    writeButtonColumn.Text = "Write"
+                    writeButtonColumn.Name = ColumnString(column)
+                    writeButtonColumn.UseColumnTextForButtonValue = False
                 Case Else
-                    Dim TC As New DataGridViewTextBoxColumn
-                    TC.SortMode = DataGridViewColumnSortMode.Programmatic
-                    TC.Name = ColumnString(column)
-                    mainDGV.Columns.Add(TC)
+                    Dim textColumn As New DataGridViewTextBoxColumn
+                    textColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+                    textColumn.Name = ColumnString(column)
+                    mainDGV.Columns.Add(textColumn)
             End Select
         Next
         mainDGV.Columns(ColIndex).HeaderText =
@@ -592,10 +592,10 @@ Partial Public Class MainForm
         If TestGridEditingAllowedAndShowMessage() Then
             If mainDGV.SelectedRows.Count = 0 Then
                 'Add single row from right click:
-                Dim CX As Integer = mainDGV.HitTest(clickPoint.X, clickPoint.Y).RowIndex
+                Dim clickedRow As Integer = mainDGV.HitTest(clickPoint.X, clickPoint.Y).RowIndex
                 ' HitTest returns -1 when the click missed every row; that case and the blank new
                 ' row are skipped.
-                If CX >= 0 AndAlso Not mainDGV.Rows(CX).IsNewRow Then mainDGV.Rows.Add(CopyRowWithValues(mainDGV.Rows(CX)))
+                If clickedRow >= 0 AndAlso Not mainDGV.Rows(clickedRow).IsNewRow Then mainDGV.Rows.Add(CopyRowWithValues(mainDGV.Rows(clickedRow)))
             Else
                 ' SelectedRows is not in grid order, so rows are sorted by index to keep their
                 ' order when appended. Each Add raises RowsAdded, which marks the window changed

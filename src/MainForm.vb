@@ -128,7 +128,7 @@ Partial Public Class MainForm
     Friend WithEvents tbLogToFileStatus As System.Windows.Forms.TextBox
     Friend WithEvents AlarmsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SDOListingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents InsertSeparatorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InsertHeadingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BeginnerModeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FindToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

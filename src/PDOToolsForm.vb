@@ -17,12 +17,12 @@ Public Class PDOToolsForm
     ''' <summary>
     ''' Refreshing on activation fills the grid at once instead of after the first 5000 ms tick.
     ''' </summary>
-    Private Sub RecentPDOsForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub PDOToolsForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         UpdatePDOGridView()
         timerForRecentPDOs.Enabled = True
     End Sub
 
-    Private Sub RecentPDOsForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub PDOToolsForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The timer is stopped on every close attempt, and Activated starts it again the next time
         ' the form is shown.
         timerForRecentPDOs.Enabled = False
@@ -39,7 +39,7 @@ Public Class PDOToolsForm
         UpdatePDOGridView()
     End Sub
 
-    Private Sub RecentPDOsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PDOToolsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'this approach prevents illegal letters, postive/negative signs, and decmial points from being entered
         recentPDOGridView.Columns("Node").ValueType = GetType(Integer)
         recentPDOGridView.Columns("PDONumber").ValueType = GetType(Integer)

@@ -209,10 +209,10 @@ Public Class SDOListingForm
             currentlyLoadedDictionary = modules(cbModules.SelectedIndex).SDOHTMLFile
             ' If no resource carries this name, the result is Nothing and the browser is blanked
             ' below.
-            Dim istring As System.IO.Stream = Me.GetType().Assembly.GetManifestResourceStream("CANOpener." & currentlyLoadedDictionary)
-            If istring IsNot Nothing Then
+            Dim listingStream As System.IO.Stream = Me.GetType().Assembly.GetManifestResourceStream("CANOpener." & currentlyLoadedDictionary)
+            If listingStream IsNot Nothing Then
                 'load from embedded resource
-                wbSDOListing.DocumentStream = istring
+                wbSDOListing.DocumentStream = listingStream
                 lblStatus.Text = "Loaded from internal cache. May not be up-to-date."
                 cmForWebBrowser.Enabled = True
             Else

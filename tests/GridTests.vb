@@ -183,7 +183,7 @@ Public Class GridTests
                    Assert.Equal("A,A,B,,B", Texts(g, C.Description))
                    Assert.Equal("0x1008", g(C.Index, 4).Value)
                    SelectRows(g, 1)
-                   form.InsertSeparatorToolStripMenuItem.PerformClick()
+                   form.InsertHeadingToolStripMenuItem.PerformClick()
                    Assert.Equal("A,A,---Heading---,B,,B", Texts(g, C.Description))
                    Assert.True(CBool(g(C.isHeading, 2).Value))
                    SelectRows(g, 0, 3)
