@@ -127,7 +127,6 @@ Friend Class AlarmForm
         Dim row As DataRow = dt.NewRow
         row("Time Stamp") = cn.DateTimeFromQDTimeStamp(alarm.TimeStamp)
         row("Node") = alarm.NodeID
-        row("Time Stamp") = cn.DateTimeFromQDTimeStamp(alarm.TimeStamp)
         row("Error String") = alarm.ErrorString
         row("Severity") = alarm.Severity
         row("Subsystem") = alarm.Subsystem
@@ -194,9 +193,8 @@ Friend Class AlarmForm
                     If rbFloat.Checked Then
                         'Send as a float, if possible
                         Dim fParm As Single
-                        Dim strParm As String = tbForceParameter.Text
 
-                        If Single.TryParse(strParm, fParm) Then
+                        If Single.TryParse(tbForceParameter.Text, fParm) Then
                             cn.WriteSDO(node, &H2212, 3, fParm, TCanType.F32)
                         Else
                             MsgBox("Enter a valid Float-32 value for Alarm Parmeter.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "CANOpener Error")
@@ -205,9 +203,8 @@ Friend Class AlarmForm
                     Else
                         'Send as a u32, if possible
                         Dim U32Parm As UInt32
-                        Dim strParm As String = tbForceParameter.Text
 
-                        If UInt32.TryParse(strParm, U32Parm) Then
+                        If UInt32.TryParse(tbForceParameter.Text, U32Parm) Then
                             cn.WriteSDO(node, &H2212, 3, U32Parm, TCanType.U32)
                         Else
                             MsgBox("Enter a valid Unsigned-32 value for Alarm Parmeter.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "CANOpener Error")

@@ -21,7 +21,6 @@ Module EmergencyReader
     Friend Function ReadFirstAlarmFromFIFO(ByVal node As Byte) As Emergency
         Dim can As RenriRia = RenriRia.Instance(False)
         Dim result As Emergency = New Emergency
-        Dim locNode As Byte = node 'Ideally we'd call AlarmSubIndex directly here but ByRef arguments in VB don't act quite exactly like C's pass-by-pointer's in this case.
 
         'Data Flow: QD_canCommon.vb -> QD_ReadSDO in CanComm.vb -> cancomm.dll.
 
@@ -30,7 +29,7 @@ Module EmergencyReader
         Dim data() As Byte = CType(can.ReadSDO(node, &H2008, 0, TCanType.Bin, 0), Byte())
 
         ' Sets result to Nothing when the queue reports empty, hence the check below.
-        GetEmergencyFromByteData(locNode, data, result)
+        GetEmergencyFromByteData(node, data, result)
 
         If result IsNot Nothing Then
             result.Source = "F"
@@ -94,7 +93,7 @@ Module EmergencyReader
                     ' subtracted, both taken as seconds. Example: raw 12000 and a reading of
                     ' 1250.0 place the alarm 50 s before now. The result is stored as seconds
                     ' since QD_TIME_ORIGIN.
-                    .TimeStamp = DateTime.Now.AddSeconds(CDbl(can.GetValueFromDomain(data, 8, TCanType.U32, 0, False) / 10 - can.ReadSDO(node, &H2002, 2, TCanType.F32, 0))).Subtract(CType(can.QD_TIME_ORIGIN, DateTime)).TotalSeconds
+                    .TimeStamp = DateTime.Now.AddSeconds(CDbl(can.GetValueFromDomain(data, 8, TCanType.U32, 0, False) / 10 - can.ReadSDO(node, &H2002, 2, TCanType.F32, 0))).Subtract(can.QD_TIME_ORIGIN).TotalSeconds
                 End With
             End If
 

@@ -42,8 +42,7 @@ Public Class FileLogForm
             dialog.Filter = "Data files (*.dat)|*.dat"
             dialog.InitialDirectory = IIf(System.IO.Directory.Exists(MainForm.logFilePath), MainForm.logFilePath, "C:")
             If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim logFileNameAndPath = dialog.FileName
-                SetLogFile(logFileNameAndPath)
+                SetLogFile(dialog.FileName)
             End If
         End Using
     End Sub

@@ -312,7 +312,7 @@ Partial Public Class MainForm
                 ' Falls back to "C:" when the remembered folder no longer exists.
                 .InitialDirectory = IIf(System.IO.Directory.Exists(lastCOPFilePath), lastCOPFilePath, "C:")
                 If .ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                    Dim copFilePath As String = CStr(.FileName)
+                    Dim copFilePath As String = .FileName
                     AddExtensionIfNeeded(copFilePath, ".cop")
                     ' Keeps the text before the last backslash as the folder for the next save
                     ' dialog.

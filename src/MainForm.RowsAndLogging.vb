@@ -403,9 +403,7 @@ Partial Public Class MainForm
 
         ' Set up columns
         Dim startOfHeadingDesc As String = ""
-        Dim colIndex As Integer
         For Each row As DataGridViewRow In mainDGV.Rows
-            colIndex = row.Index
             ' Heading rows add no column. Their description is passed as the group for the rows
             ' that follow; rows before the first heading get "".
             If row.Cells(ColHeader).Value Then
@@ -414,7 +412,7 @@ Partial Public Class MainForm
             Else
                 ' Column keys come from the row index, so rows must not move or change while
                 ' logging; StartLogging turns off drag-drop and editing for this reason.
-                logFile.AddColumn(DataFileKeyFromRow(colIndex), _
+                logFile.AddColumn(DataFileKeyFromRow(row.Index), _
                                     row.Cells(ColDescription).Value, _
                                     TStartupAxisType.mvStartupAxisNone, _
                                     TScaleType.mvLinearScale, _

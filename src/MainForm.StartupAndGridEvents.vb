@@ -297,9 +297,6 @@ Partial Public Class MainForm
 
         'This event is fired when a new row is added to a DataGridView.
 
-        'Define variables for convenience:
-        Dim newRow As DataGridViewRow = e.Row
-
         'Set default values for all cells in current row:
         If e.Row.Index = 0 Then
             'Use blank template for first row:
@@ -319,13 +316,13 @@ Partial Public Class MainForm
                     ' Hex(11) = "0xB". Hex does not pad, so leading zeros are lost. If the parse
                     ' fails, the previous row's text is copied unchanged.
                     If Short.TryParse(Replace(CStr(mainDGV.Item(ColSubindex, e.Row.Index - 1).Value), "0x", ""), NumberStyles.HexNumber, CultureInfo.InvariantCulture, subIX) Then
-                        newRow.Cells(ColSubindex).Value = "0x" & Hex(subIX + 1)
+                        e.Row.Cells(ColSubindex).Value = "0x" & Hex(subIX + 1)
                     Else
-                        newRow.Cells(ColSubindex).Value =
+                        e.Row.Cells(ColSubindex).Value =
                             mainDGV.Item(ColSubindex, e.Row.Index - 1).Value
                     End If
                 Else
-                    newRow.Cells(column).Value =
+                    e.Row.Cells(column).Value =
                         mainDGV.Item(column, e.Row.Index - 1).Value
                 End If
             Next

@@ -301,7 +301,7 @@ Class MultiVuDataFile : Implements IDisposable
         End If
 
         ' compare each header
-        Dim newCol As DataColumn = New DataColumn
+        Dim newCol As DataColumn
         ' Labels are compared by position, walking ColumnList in its own order and matching it
         ' against the file's header fields left to right.
         For i As Integer = 1 To ColumnList.Count

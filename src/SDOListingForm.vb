@@ -565,7 +565,7 @@ Public Class SDOListingForm
     Private Function GetCleanDescription(ByVal descriptionToClean As String) As String
         ' Only spaces are trimmed from the ends, and each CRLF becomes ", ", e.g. "Gain\r\nOffset
         ' " gives "Gain, Offset".
-        Return descriptionToClean.Trim(New Char() {CChar(" ")}).Replace(vbCrLf, ", ")
+        Return descriptionToClean.Trim(New Char() {" "c}).Replace(vbCrLf, ", ")
     End Function
 
     Private Function HTMLDocumentationSDOTypeToDisplayType(ByVal htmlSDOType As String) As String

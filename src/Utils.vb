@@ -15,7 +15,7 @@ Friend Class Utils
         'Try to get an instance of MultiVu. If a MultiVu server is already running then get an instance, otherwise run a temporary instance
 
         'Get a list of installed MultiVu applications
-        Dim multiVuInstalledApps As List(Of String) = (New String() {"QD.MULTIVU.MPMS3.1", "QD.MULTIVU.DYNACOOL.1", "QD.MULTIVU.PPMS.1", "QD.MULTIVU.VERSALAB.1", "QD.MULTIVU.OPTICOOL.1"}).Where(Function(installedApplication) Not IsNothing(System.Type.GetTypeFromProgID(installedApplication))).Select(Function(installedApp) installedApp).ToList
+        Dim multiVuInstalledApps As List(Of String) = (New String() {"QD.MULTIVU.MPMS3.1", "QD.MULTIVU.DYNACOOL.1", "QD.MULTIVU.PPMS.1", "QD.MULTIVU.VERSALAB.1", "QD.MULTIVU.OPTICOOL.1"}).Where(Function(installedApplication) Not IsNothing(System.Type.GetTypeFromProgID(installedApplication))).ToList
 
         Dim multiVuPaths As Collection = New Collection
 
@@ -23,7 +23,6 @@ Friend Class Utils
         If multiVuInstalledApps.Count = 0 Then Return Nothing
 
         'Try to return a running instance of a MultiVu application
-        Dim multiVuInstance As Object
         For Each multiVuApp In multiVuInstalledApps
 
             Dim key As RegistryKey
@@ -55,8 +54,7 @@ Friend Class Utils
                     If syncProcess.StartInfo.UserName = System.Diagnostics.Process.GetCurrentProcess.StartInfo.UserName Then
                         'MultiVu is running in the same user context, so we can try to get an instance of it
                         Try
-                            multiVuInstance = CreateObject(multiVuApp)
-                            Return multiVuInstance
+                            Return CreateObject(multiVuApp)
                         Catch ex As Exception
                             'nothing else we can do about it
                         End Try
@@ -71,8 +69,7 @@ Friend Class Utils
             'If not running in simulation then try to particular instance of a multivu app
             If startInSimulationMode = False Then
                 Try
-                    multiVuInstance = CreateObject(multiVuApp)
-                    Return multiVuInstance
+                    Return CreateObject(multiVuApp)
                 Catch ex As Exception
                     Continue For
                 End Try
@@ -86,8 +83,7 @@ Friend Class Utils
                     ' Fixed 500 ms grace period before connecting; any failure moves on to the
                     ' next installed app.
                     Threading.Thread.Sleep(500)
-                    multiVuInstance = CreateObject(multiVuApp)
-                    Return multiVuInstance
+                    Return CreateObject(multiVuApp)
                 Catch ex As Exception
                     'can't run MultiVu, not a lot else we can do
                 End Try
@@ -180,8 +176,7 @@ Friend Class Utils
     End Function
 
     Public Shared Function GetDesktopFolder() As String
-        Dim desktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-        Return desktopFolder
+        Return Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
     End Function
 
     ''' <summary>
