@@ -53,7 +53,7 @@ Public Class BusTests
         Return text.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).SkipWhile(Function(l) l <> "[Data]").Skip(1).ToArray()
     End Function
 
-    ' Job 9: display logging
+    ' Display logging
 
     <Fact>
     Public Sub AutoReadReadsEnabledRowsUntilOff()
@@ -129,7 +129,7 @@ Public Class BusTests
                End Sub)
     End Sub
 
-    ' Job 10: log to file
+    ' Log to file
 
     <Fact>
     Public Sub LogToFileWritesMultiVuFileUntilStop()
@@ -329,7 +329,7 @@ Public Class BusTests
                End Sub)
     End Sub
 
-    ' Job 11: PDO rows
+    ' PDO rows
 
     <Fact>
     Public Sub PdoFillsEnabledPdoRowsAtTheirOffsets()
@@ -364,7 +364,7 @@ Public Class BusTests
                End Sub)
     End Sub
 
-    ' Job 12: PDO Tools
+    ' PDO Tools
 
     <Fact>
     Public Sub PdoToolsListsPdosConvertsCOBIDAndConfiguresPdo()

@@ -48,7 +48,7 @@ Public Class GridTests
         Return String.Join(",", From r As DataGridViewRow In g.Rows Select CStr(r.Cells(column).Value))
     End Function
 
-    ' Job 2: Read button, Enter and Read Selected.
+    ' Read button, Enter and Read Selected.
     <Fact>
     Public Sub ReadButtonEnterAndReadSelectedShowValues()
         UI.Run(Sub()
@@ -70,7 +70,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 2: display of values by format, type and byte offset.
+    ' Display of values by format, type and byte offset.
     <Fact>
     Public Sub ReadShowsValuesByFormatTypeAndByteOffset()
         UI.Run(Sub()
@@ -86,7 +86,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 2: errors named in the status.
+    ' Errors named in the status.
     <Fact>
     Public Sub ReadErrorsAreNamed()
         UI.Run(Sub()
@@ -106,7 +106,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 3: Write button, Shift+Enter and Write Selected, read back.
+    ' Write button, Shift+Enter and Write Selected, read back.
     <Fact>
     Public Sub WriteButtonShiftEnterAndWriteSelectedStoreValues()
         UI.Run(Sub()
@@ -126,7 +126,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 3: typed conversion of the input, read back as the bytes written.
+    ' Typed conversion of the input, read back as the bytes written.
     <Fact>
     Public Sub WriteConvertsInputByType()
         UI.Run(Sub()
@@ -143,7 +143,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 3: errors named in the write status.
+    ' Errors named in the write status.
     <Fact>
     Public Sub WriteErrorsAreNamed()
         UI.Run(Sub()
@@ -167,7 +167,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: add row, copy to end / below, insert heading, delete.
+    ' Add row, copy to end / below, insert heading, delete.
     <Fact>
     Public Sub EditMenusAddCopyInsertHeadingAndDelete()
         UI.Run(Sub()
@@ -196,7 +196,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: enable/disable, set node / index, highlight for the selected rows.
+    ' Enable/disable, set node / index, highlight for the selected rows.
     <Fact>
     Public Sub SelectedRowsEnableSetNodeIndexAndHighlight()
         UI.Run(Sub()
@@ -226,7 +226,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: a heading's Enabled check box cascades to the rows under it.
+    ' A heading's Enabled check box cascades to the rows under it.
     <Fact>
     Public Sub HeadingEnabledCascadesToItsRows()
         UI.Run(Sub()
@@ -243,7 +243,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: validation of node, index, subindex and byte offset cells.
+    ' Validation of node, index, subindex and byte offset cells.
     <Fact>
     Public Sub ValidationMarksBadCellsRedAndNormalisesIndexes()
         UI.Run(Sub()
@@ -268,7 +268,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4/8: automatic row addition; a row the user adds copies the row above, subindex counted up.
+    ' Automatic row addition; a row the user adds copies the row above, subindex counted up.
     <Fact>
     Public Sub AutomaticRowAdditionCopiesRowAbove()
         UI.Run(Sub()
@@ -301,7 +301,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: drag a row to another place.
+    ' Drag a row to another place.
     <Fact>
     Public Sub DragMovesRow()
         UI.Run(Sub()
@@ -340,7 +340,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 4: Sanitize Descriptions after its confirm box, past the empty new row of Automatic Row Addition.
+    ' Sanitize Descriptions after its confirm box, past the empty new row of Automatic Row Addition.
     <Fact>
     Public Sub SanitizeDescriptionsRemovesQuotesWhenConfirmed()
         UI.Run(Sub()
@@ -362,7 +362,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 7: Find / Find Next in all columns, past an unread row, with wrap and not found.
+    ' Find / Find Next in all columns, past an unread row, with wrap and not found.
     <Fact>
     Public Sub FindAndFindNextGoToMatches()
         UI.Run(Sub()
@@ -397,7 +397,7 @@ Public Class GridTests
                End Sub)
     End Sub
 
-    ' Job 8: the Options menu changes the grid and My.Settings.
+    ' The Options menu changes the grid and My.Settings.
     <Fact>
     Public Sub OptionsMenuChangesGridAndSettings()
         UI.Run(Sub()

@@ -21,7 +21,6 @@ Public Class ToolsTests
         Return (From r As DataGridViewRow In frm.dgvEmcy.Rows Select CStr(r.Cells(column).Value)).ToArray()
     End Function
 
-    ' Job 13
     <Fact>
     Public Sub OperationalControlSetsAndReadsState()
         UI.Run(Sub()
@@ -68,7 +67,6 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
-    ' Job 14
     <Fact>
     Public Sub EmergencyIsListedAndShownInMainWindow()
         UI.Run(Sub()
@@ -211,7 +209,6 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
-    ' Job 15
     <Fact>
     Public Sub TimeStampNowShowsCurrentTime()
         UI.Run(Sub()
@@ -242,7 +239,6 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
-    ' Job 16
     <Fact>
     Public Sub LargeDisplayShowsAndFollowsValue()
         UI.Run(Sub()
@@ -286,7 +282,6 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
-    ' Job 17
     <Fact>
     Public Sub HelpAndAboutShow()
         UI.Run(Sub()
@@ -320,7 +315,6 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
-    ' Job 18
     <Fact>
     Public Sub SDOListingsStayBehindPassword()
         UI.Run(Sub()
@@ -377,7 +371,6 @@ Public Class ToolsTests
         Next
     End Sub
 
-    ' Job 20
     <Fact>
     Public Sub Model6000IsAbsentOnMono()
         UI.Run(Sub()
@@ -391,7 +384,7 @@ Public Class ToolsTests
                End Sub)
     End Sub
 
-    ' Job 20: Read Model 6000 Descriptions, with the PPMS access the grid has when Model6000 is enabled.
+    ' Read Model 6000 Descriptions, with the PPMS access the grid has when Model6000 is enabled.
     <Fact>
     Public Sub Model6000DescriptionsAddPPMSRows()
         UI.Run(Sub()
