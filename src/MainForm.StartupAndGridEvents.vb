@@ -220,7 +220,7 @@ Partial Public Class MainForm
         'Load log file:
         SetLogFile(My.Settings.LogFilePath & "\CANOpener.dat")
 
-        'Check for and open *.QDCANOPEN file from command line:
+        'Check for and open *.cop file from command line:
         Dim commandArgs() As String = Environment.GetCommandLineArgs()
         Dim commandLineFileOpened As Boolean = False
         ' Element 0 is the program path, so the file to open is element 1. Any later arguments are

@@ -29,7 +29,7 @@ Partial Public Class MainForm
     'Indicates whether a single acquisition is in progress
     Private acquiringOnce As Boolean = False
 
-    'Keeps track of the most recent file path from which a .copx file was opened
+    'Keeps track of the most recent file path from which a .cop file was opened
     Private lastCOPFilePath As String = "C:"
 
     Private saveFileName As String = ""
@@ -42,7 +42,7 @@ Partial Public Class MainForm
     'end of instance data
 
 
-    'MultiVu data file, based on the "root" of its companion .copx file name
+    'MultiVu data file, based on the "root" of its companion .cop file name
     Dim logFile As New MultiVuDataFile()
 
     'Styles for datagrid
