@@ -3,10 +3,6 @@ Imports System.IO
 Partial Public Class MainForm
     Inherits Form
 
-#Region "Declarations"
-
-#End Region
-
 #Region "File/Menu Handlers - Open/Save Template"
 
 #Region "Open CANOpener File Action"

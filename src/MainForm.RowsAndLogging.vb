@@ -1,16 +1,6 @@
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    ' Variables used when reading or writing to DAT files
-    ' Styles for heading rows
-    ' Styles for editable cells
-    ' List of rows that are mapped to PDOs
-    ' Handle events and errors from CAN library
-    ' Handle form objects
-    ' Set global variables used to check file open when form is first displayed
-
-    'Required by the Windows Form Designer
-
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -6,18 +6,6 @@ Public Class TimeStampForm
 
 #End Region
 
-#Region " Constructors & Destructors "
-
-#End Region
-
-#Region " Private methods "
-
-#End Region
-
-#Region " Public Methods "
-
-#End Region
-
 #Region "Form and Form control handlers"
 
     ''' <summary>
